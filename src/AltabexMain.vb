@@ -513,7 +513,7 @@ Public Class AltabexMain
             AuditFailed.Add("IUCD")
         End Try
         Try
-            If ServiceControls.GetServiceState("LearnDis") And (CurrentService = "" Or CurrentService = "LearnDis") Then
+            If ServiceControls.GetServiceState("LearnDis") And (CurrentService = "" Or CurrentService = "LearnDis") And LearnDis.AuditCompleted = False Then
                 claimCount += LearnDis.DoAudit(MainBackgroundWorker)
             End If
         Catch ex As Exception
@@ -757,7 +757,7 @@ Public Class AltabexMain
         If LearnDis.AuditCompleted Then
             removeRunMenuItem("LearnDis")
             If LearnDis.NoPatients = True Then
-                If CurrentService = "" Or CurrentService = "LearnDis" Then AuditNoPatients.Add("Leaning Disabilities")
+                If CurrentService = "" Or CurrentService = "LearnDis" Then AuditNoPatients.Add("Learning Disabilities")
             Else
                 hasReports = True
                 TabControlServices.TabPages.Add(LearnDis.getTab)
@@ -1031,7 +1031,7 @@ Public Class AltabexMain
                 IUCD.DebugPatient(CType(patientInfo, Patient).PatientKey)
             Case "Minor Injury"
                 MinorInjury.DebugPatient(CType(patientInfo, Patient).PatientKey)
-            Case "Minor Surgery / Implanon"
+            Case "Minor Surgery / Implanon", "Minor Surgery"
                 MinorSurgery.DebugPatient(CType(patientInfo, Patient).PatientKey)
             Case "Multiple Sclerosis"
                 MultipleSclerosis.DebugPatient(CType(patientInfo, Patient).PatientKey)
@@ -1063,8 +1063,8 @@ Public Class AltabexMain
 
         'Add criteria for SH which has sub threshold criteria
         If claimInfo.ServiceName = "Sexual Health" Then
-            ' Sexual Health lists the text of every child node. The grandchildren of a child whose
-            ' ImageIndex is 13 are added under it, one per line with a " - " prefix.
+            ' Sexual Health lists the text of every child node. The grandchildren whose ImageIndex
+            ' is 13 are added under it, one per line with a " - " prefix.
             For Each serviceNode As TreeNode In ClaimNode.Nodes
                 If criteria = "" Then
                     criteria = serviceNode.Text
@@ -1072,7 +1072,7 @@ Public Class AltabexMain
                     criteria &= vbCrLf & serviceNode.Text
                 End If
                 For Each ic As TreeNode In serviceNode.Nodes
-                    If serviceNode.ImageIndex = 13 Then
+                    If ic.ImageIndex = 13 Then
                         criteria &= vbCrLf & " - " & ic.Text
                     End If
                 Next

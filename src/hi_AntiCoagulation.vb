@@ -312,7 +312,7 @@ Public Class hi_AntiCoagulation
                     ' later, so the patient is off the register. With a row start of 05/05/2022,
                     ' that same stop is not later, so the scan ends and the patient stays on.
                     readcodedata = temptable.Select(ReadCodes.GetWhere("service"), "StartDate DESC, ReadCode")      '1 = start, 2 = stop
-                    Dim pretendStartDate As Date
+                    Dim pretendStartDate As Date = Nothing
                     EarlyLabelData = Nothing
                     earlyReadCode = ""
                     OnRegister = True
@@ -565,6 +565,7 @@ Public Class hi_AntiCoagulation
                         If pointsTest = 6 Then
                             'full points
                             pass = True
+                            counts.Incriment("Passed")
                             If OnRegister Then
                                 NodeName.ImageIndex = 0
                                 NodeName.SelectedImageIndex = 0
@@ -575,6 +576,7 @@ Public Class hi_AntiCoagulation
                         Else
                             'not full points
                             pass = False
+                            counts.Incriment("Failed")
 
                             If OnRegister Then
                                 NodeName.ImageIndex = 0
