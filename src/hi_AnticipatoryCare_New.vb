@@ -656,7 +656,7 @@ Public Class hi_AnticipatoryCare_New
     End Sub
 
     Protected Sub PolyRegisterReport(ByVal sender As Object, ByVal e As EventArgs) Handles MenuPolyRegister.Click, BtnPolyRegister.Click
-        Dim CrReport As New hi_Poly_Register()
+        Dim CrReport As New hi_Polypharmacy_Register()
         Dim RepForm As New Reports("Polypharmacy Register Report", CrReport)
         CrReport.SetDataSource(_AuditTable)
         CrReport.ParameterFields("PracticeName").CurrentValues.AddValue(SVToolMain.PracticeName)
