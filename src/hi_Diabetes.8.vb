@@ -10,17 +10,6 @@ Partial Public Class hi_Diabetes
         Inherits EnhancedService.CountsClass
 
         'Consultants/Nurse Practitioners
-        Public OutcomeCholseterol As CountsClass.CountItem
-        Public OutcomeBloodPressure As CountsClass.CountItem
-        Public WithConsultant16to25_total As CountsClass.CountItem
-        Public WithConsultant26to35_patients As CountsClass.CountItem
-        Public WithConsultant26to35_total As CountsClass.CountItem
-        Public WithConsultant36to45_total As CountsClass.CountItem
-        Public WithConsultant46to55_patients As CountsClass.CountItem
-        Public WithConsultant46to55_total As CountsClass.CountItem
-        Public WithConsultant56to65_patients As CountsClass.CountItem
-        Public WithConsultant56to65_total As CountsClass.CountItem
-        Public WithConsultantOver65_total As CountsClass.CountItem
         ''' <summary>
         ''' Cases are tested top to bottom and the first match wins, so each upper bound is
         ''' inclusive. For example, 25 counts as 16to25 and 26 as 26to35. Ages 15 and under,
