@@ -254,11 +254,6 @@ Public Class hi_COPD
                         Else
                             row("Rehab") = "Fail"
                         End If
-                        'Add to fails if no entry
-                        If c_Date = Nothing Then
-                            HasFails = True
-                            SVToolMain.addToFails(MainDataSet, servicename, "COPD Follow-Up", "Pulmonary rehab not recorded", row)
-                        End If
                         passed = found
                         If passed Then
                             counts.Incriment("pass")

@@ -1644,6 +1644,8 @@ Public Class hi_Diabetes_new
         Dim tmpProgressIncrement As Decimal = 0
 
 
+        ' The results must fall in the 15 months before the audit date (the fail texts' rule).
+        FifteenStart = AuditEnd.AddMonths(-15)
         _AuditTable.Clear()
 
         ' Sorted by name and then newest first. The first trigger seen for a patient is therefore

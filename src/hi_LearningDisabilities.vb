@@ -107,11 +107,9 @@ Public Class hi_LearningDisabilities
     End Sub
 
     ''' <summary>
-    ''' A register without claims, so it always returns 0. ExecuteAudit calls this without the
-    ''' AuditCompleted test the other services have, so a finished audit is not run again.
+    ''' A register without claims, so it always returns 0.
     ''' </summary>
     Public Function DoAudit(ByVal worker As System.ComponentModel.BackgroundWorker) As Integer
-        If AuditState Then Return 0
         FillPatients(AuditTable, ReadCodes.GetTriggerWhere, MainDataSet, worker, False, TriggerErrors, "", False)
         ' One row per patient: the earliest register entry is kept.
         Dim registered As New List(Of String)

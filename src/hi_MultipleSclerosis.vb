@@ -206,7 +206,7 @@ Public Class hi_MultipleSclerosis
                         recordedDiag = StartDate.Date
                         addNode(node, TreeIcon.neutral, "Diagnosis - " & recordedDiag.ToString("dd/MM/yyyy"), " Diagnosis: " & testArray(0)("ReadCode"), "Diagnosis", Color.DarkGreen)
                         _patient("Diagnosis") = "Pass"
-                        _patient("DiagnosisDate") = recordedDiag.ToString("dd/MM/yyyy")
+                        _patient("DiagnosisDate") = recordedDiag
                         counts.Incriment("Diagnosis")
                         _pointsAvailable += 1
                         pointsAtEnd += 1

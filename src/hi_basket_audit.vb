@@ -47,11 +47,10 @@ Module hi_basket_audit
                 "Connect Timeout=60;Provider=""SQLOLEDB.1"";Workstation ID=WORKSTATION01;" & _
                 "Use Encryption for Data=False;OLE DB Services=-4"
 
-        Dim ThisConnection As New OleDbConnection(ConnectionString)
-
         ' Any connection or query failure is ignored here. The file is still written with whatever
         ' rows were loaded, possibly only the Root element.
         Try
+            Dim ThisConnection As New OleDbConnection(ConnectionString)
             ThisConnection.Open()
 
             Dim isPatients As Boolean = False

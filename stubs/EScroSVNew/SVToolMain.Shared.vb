@@ -156,15 +156,24 @@ Namespace EScroSVNew
 
 #Region "Helpers the services call"
         ''' <summary>
-        ''' Adds a node under parent (when given) and returns it. The tooltip and its title go in
-        ''' a tooltip-only TreeInfo tag, which the service tab shows on hover; child, when given,
-        ''' is nested under the new node.
+        ''' Adds a node under parent (when given) and returns it: child, when given, is the node
+        ''' filled in (with the children the service gave it), else a new one. The tooltip and its
+        ''' title go in the node's TreeInfo tag, or a tooltip-only one, which the tab shows on hover.
         ''' </summary>
         Public Shared Function addNode(ByVal parent As TreeNode, ByVal icon As TreeIcon, ByVal text As String, Optional ByVal toolTip As String = "", Optional ByVal toolTipTitle As String = "", Optional ByVal colour As Color = Nothing, Optional ByVal child As TreeNode = Nothing) As TreeNode
-            Dim node As New TreeNode(text, icon, icon)
+            Dim node As TreeNode = If(child, New TreeNode)
+            node.Text = text
+            node.ImageIndex = icon
+            node.SelectedImageIndex = icon
             If Not colour.IsEmpty Then node.ForeColor = colour
-            If toolTip <> "" Or toolTipTitle <> "" Then node.Tag = TreeInfo.ToolTipOnly(toolTip, toolTipTitle)
-            If child IsNot Nothing Then node.Nodes.Add(child)
+            If toolTip <> "" Or toolTipTitle <> "" Then
+                If TypeOf node.Tag Is TreeInfo Then
+                    CType(node.Tag, TreeInfo).ToolTipText = toolTip
+                    CType(node.Tag, TreeInfo).ToolTipTitle = toolTipTitle
+                Else
+                    node.Tag = TreeInfo.ToolTipOnly(toolTip, toolTipTitle)
+                End If
+            End If
             If parent IsNot Nothing Then parent.Nodes.Add(node)
             Return node
         End Function

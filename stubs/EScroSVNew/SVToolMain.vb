@@ -173,7 +173,7 @@ Namespace EScroSVNew
         ''' The audit period: from the start of the financial year (1 April) to periodEnd. A run for
         ''' another period than the last one starts afresh (ResetTool).
         ''' </summary>
-        Private Sub SetPeriod(ByVal periodEnd As Date, ByVal yearEnd As Boolean)
+        Friend Sub SetPeriod(ByVal periodEnd As Date, ByVal yearEnd As Boolean)
             If runStarted And (periodEnd <> AuditEnd Or yearEnd <> YearEndAudit) Then ResetTool(False)
             startOfYear = New Date(If(periodEnd.Month > 3, periodEnd.Year, periodEnd.Year - 1), 4, 1)
             endOfYear = startOfYear.AddYears(1).AddDays(-1)
@@ -205,10 +205,13 @@ Namespace EScroSVNew
             For Each s As EnhancedService In EnhancedService.Services
                 If s.ServiceEnabled() And (service = "" Or service = s.ServiceName) And Not s.AuditComplete() Then
                     queued.Add(s)
-                    QueryReadcodes.AddTrigger(s.ServiceName, 1, s.Triggers)
-                    QueryReadcodes.Add(s.ServiceName, "", 0, s.AuditReadCodes)
-                    If s.AuditScriptQuery <> "" Then ScriptOr = AppendSqlOr(ScriptOr, s.AuditScriptQuery)
-                    If s.UseScreening Then useScreeningEvents = True
+                    ' The program's initServices registers Diabetes itself: not a second time.
+                    If QueryReadcodes.GetReadCodes(s.ServiceName).Length = 0 Then
+                        QueryReadcodes.AddTrigger(s.ServiceName, 1, s.Triggers)
+                        QueryReadcodes.Add(s.ServiceName, "", 0, s.AuditReadCodes)
+                        If s.AuditScriptQuery <> "" Then ScriptOr = AppendSqlOr(ScriptOr, s.AuditScriptQuery)
+                        If s.UseScreening Then useScreeningEvents = True
+                    End If
                 End If
             Next
             ' The services write the export lines on the worker: the grid lets go of them meanwhile.
