@@ -355,7 +355,7 @@ Namespace EScroSVNew
 
         ''' <summary>Puts the service's report items under its name in the Reports menu (once).</summary>
         Public Sub AddReportToMenu(ByVal reportsMenu As ToolStripMenuItem)
-            If Not reportsMenu.DropDownItems.Contains(reportMenu) Then reportsMenu.DropDownItems.Add(reportMenu)
+            If reportMenu.DropDownItems.Count > 0 And Not reportsMenu.DropDownItems.Contains(reportMenu) Then reportsMenu.DropDownItems.Add(reportMenu)
         End Sub
 
         ''' <summary>Rebuilds the tree: the service's groups, then the error groups when Show Errors is ticked.</summary>
