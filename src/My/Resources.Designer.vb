@@ -1,31 +1,31 @@
 Namespace My.Resources
 
     ''' <summary>
-    ''' The program's images, embedded from My\Resources as PNG files.
+    ''' The program's resources (My\Resources.resx): the images of the main window.
     ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
     Friend Module Resources
 
-        Private Function GetImage(ByVal name As String) As System.Drawing.Bitmap
-            Using stream As System.IO.Stream = GetType(Resources).Assembly.GetManifestResourceStream("Altabex." & name & ".png")
-                Return New System.Drawing.Bitmap(stream)
-            End Using
-        End Function
+        Private resourceMan As Global.System.Resources.ResourceManager
 
-        ''' <summary>
-        ''' The splash image of the main window.
-        ''' </summary>
-        Friend ReadOnly Property nhs_altabex_splash() As System.Drawing.Bitmap
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                Return GetImage("nhs_altabex_splash")
+                If resourceMan Is Nothing Then
+                    resourceMan = New Global.System.Resources.ResourceManager("Altabex.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
             End Get
         End Property
 
-        ''' <summary>
-        ''' The reporting logo of the main window.
-        ''' </summary>
         Friend ReadOnly Property hi_logo() As System.Drawing.Bitmap
             Get
-                Return GetImage("hi_logo")
+                Return CType(ResourceManager.GetObject("hi_logo"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property nhs_altabex_splash() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("nhs_altabex_splash"), System.Drawing.Bitmap)
             End Get
         End Property
 
