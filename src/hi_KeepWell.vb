@@ -55,7 +55,7 @@ Public Class hi_KeepWell
     Protected Overrides Sub CompleteAudit()
         MyBase.output.AddSummary("Number of patients with a Keep Well health check", counts.Patients.Value)
         ' The register has no fee, so the income is 0.
-        SVToolMain.AddToFinancial(_MainDataSet, ServiceName, counts.Patients.Value, SVToolMain.ServiceControls.getBudget(ServiceName), 0)
+        SVToolMain.AddToFinancial(_MainDataSet, ServiceName, counts.Patients.Value, BudgetValue, 0)
     End Sub
 
     Protected Overloads Overrides Sub LocalNodes()

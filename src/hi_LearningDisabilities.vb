@@ -240,16 +240,7 @@ Public Class hi_LearningDisabilities
             Next
             fullList.Expand()
             Tab.addNode(fullList)
-            If errorMenu.Checked Then
-                If TriggerErrors.Nodes.Count > 0 Then
-                    TriggerErrors.Collapse()
-                    Tab.addNode(TriggerErrors)
-                End If
-                If UnhandledErrors.Nodes.Count > 0 Then
-                    UnhandledErrors.Collapse()
-                    Tab.addNode(UnhandledErrors)
-                End If
-            End If
+            If errorMenu.Checked Then ToggleErrors(True)
         End If
     End Sub
 End Class

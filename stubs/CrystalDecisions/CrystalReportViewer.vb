@@ -26,8 +26,7 @@ Namespace CrystalDecisions.Windows.Forms
                 lines.Add(field.Name & " = " & If(values.Count = 0, "(not set)", String.Join(", ", values.ConvertAll(Function(v) CStr(v)))))
             Next
             Heading.Text = String.Join(vbCrLf, lines)
-            Dim data = TryCast(report.Data, DataSet)
-            Grid.DataSource = If(data IsNot Nothing AndAlso data.Tables.Count > 0, data.Tables(0), report.Data)
+            Grid.DataSource = report.Data
         End Sub
     End Class
 

@@ -5,7 +5,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
     Public Class ReportDocument
         Inherits System.ComponentModel.Component
 
-        Friend Data As Object
+        Friend Data As DataTable
 
         Public Sub New()
             ' The parameters a report class declares (Parameter_<name>) come first, in its order.
@@ -21,10 +21,6 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
         Public Sub SetDataSource(ByVal dataTable As DataTable)
             Data = dataTable
-        End Sub
-
-        Public Sub SetDataSource(ByVal dataSet As DataSet)
-            Data = dataSet
         End Sub
     End Class
 

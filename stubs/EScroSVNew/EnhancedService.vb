@@ -266,7 +266,7 @@ Namespace EScroSVNew
                     ret.pass = ret.ResultDate >= fromDate.Date
                     comment = If(ret.pass, "Passed", "Failed") & ": most recent result" & rule
                 End If
-                criteria.addEvent(CStr(r("ReadCode")), CDate(r("StartDate")), Text(r("Value")), Text(r("Source")), comment)
+                criteria.addEvent(CStr(r("ReadCode")), CDate(r("StartDate")), RCData.Text(r, "Value"), RCData.Text(r, "Source"), comment)
             Next
             criteria.passed = ret.pass
             Return ret
@@ -275,12 +275,8 @@ Namespace EScroSVNew
         Private Shared Sub SetResult(ByVal ret As AuditResult, ByVal r As DataRow)
             ret.ResultDate = CDate(r("StartDate")).Date
             ret.ReadCode = CStr(r("ReadCode"))
-            ret.value = Text(r("Value"))
+            ret.value = RCData.Text(r, "Value")
         End Sub
-
-        Private Shared Function Text(ByVal value As Object) As String
-            Return If(IsDBNull(value), "", CStr(value))
-        End Function
 
         ''' <summary>The first whole number in text (e.g. "Score: 5" gives 5), -1 when there is none.</summary>
         Protected Function GetIntegerValue(ByVal text As String) As Integer
@@ -419,9 +415,6 @@ Namespace EScroSVNew
             Private ReadOnly items As New List(Of CountItem)
             Public pass As CountItem = NewCount()
             Public fail As CountItem = NewCount()
-
-            Public Sub New()
-            End Sub
 
             Protected Function NewCount() As CountItem
                 Dim item As New CountItem

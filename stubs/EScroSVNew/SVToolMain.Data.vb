@@ -59,7 +59,7 @@ Namespace EScroSVNew
                 t("EncounterKey") = r("EncounterKey")
                 t("StartDate") = EventDate(r)
                 t("DateRecorded") = r("DateRecorded")
-                t("Extension") = If(IsDBNull(r("ReadCodeMeaningExtension")), "", r("ReadCodeMeaningExtension"))
+                t("Extension") = RCData.Text(r, "ReadCodeMeaningExtension")
                 RcData.Triggers.Rows.Add(t)
             Next
 
@@ -118,7 +118,7 @@ Namespace EScroSVNew
         Private Sub AddEvents(ByVal events() As DataRow, ByVal triggered As HashSet(Of String), ByVal source As String)
             For Each r As DataRow In events
                 If triggered.Contains(CStr(r("PatientKey"))) And EventDate(r) <> Nothing Then
-                    RcData.ReadCodes.Rows.Add(r("PatientKey"), r("ReadCode"), EventDate(r), r("DateRecorded"), r("EncounterKey"), If(IsDBNull(r("ReadCodeMeaningExtension")), "", r("ReadCodeMeaningExtension")), source)
+                    RcData.ReadCodes.Rows.Add(r("PatientKey"), r("ReadCode"), EventDate(r), r("DateRecorded"), r("EncounterKey"), RCData.Text(r, "ReadCodeMeaningExtension"), source)
                 End If
             Next
         End Sub

@@ -7,9 +7,9 @@ Namespace EScroSVNew
 
     Partial Public Class SVToolMain
 
-        ''' <summary>The submission folder, the temporary folder when none is set (as hi_basket_audit).</summary>
+        ''' <summary>The submission folder (made when missing), the temporary folder when none is set (as hi_basket_audit).</summary>
         Friend Shared Function SubmissionFolder() As String
-            Return IO.Path.GetFullPath(If(SubmissionDir = "", IO.Path.GetTempPath(), SubmissionDir))
+            Return IO.Directory.CreateDirectory(If(SubmissionDir = "", IO.Path.GetTempPath(), SubmissionDir)).FullName
         End Function
 
         ''' <summary>The claims and export lines on the submission page.</summary>
@@ -21,7 +21,7 @@ Namespace EScroSVNew
 
         ''' <summary>Readies the submission: the folder exists and the page shows the lines to send.</summary>
         Public Sub popSubmit()
-            IO.Directory.CreateDirectory(SubmissionFolder())
+            SubmissionFolder()
             ShowSubmission()
         End Sub
 
@@ -30,7 +30,6 @@ Namespace EScroSVNew
         ''' includeFinancial, the financial lines) into the submission folder; returns its path.
         ''' </summary>
         Public Function createXML(ByVal includeFinancial As Boolean) As String
-            IO.Directory.CreateDirectory(SubmissionFolder())
             Dim path As String = IO.Path.Combine(SubmissionFolder(), "Submission_" & PracticeCode & "_" & AuditEnd.ToString("MMM_yy") & If(YearEndAudit, "_EOY", "") & ".xml")
             Using xtw As New System.Xml.XmlTextWriter(path, System.Text.Encoding.UTF8)
                 xtw.Formatting = System.Xml.Formatting.Indented
@@ -79,7 +78,6 @@ Namespace EScroSVNew
                         client.Host = server(0)
                         If server.Length > 1 Then client.Port = CInt(server(1))
                     Else
-                        IO.Directory.CreateDirectory(SubmissionFolder())
                         client.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.SpecifiedPickupDirectory
                         client.PickupDirectoryLocation = SubmissionFolder()
                     End If

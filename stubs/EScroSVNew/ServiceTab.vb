@@ -61,18 +61,19 @@ Namespace EScroSVNew
         End Sub
 
         Public Sub AddReportButtons(ByVal ParamArray buttons() As Button)
-            For Each b As Button In buttons
-                b.AutoSize = True
-            Next
-            reportPanel.Controls.AddRange(buttons)
+            AddButtons(reportPanel, buttons)
         End Sub
 
         ''' <summary>The grouping radio buttons; the service handles their CheckedChanged.</summary>
         Public Sub AddGroupButtons(ByVal ParamArray buttons() As RadioButton)
-            For Each b As RadioButton In buttons
+            AddButtons(groupPanel, buttons)
+        End Sub
+
+        Private Shared Sub AddButtons(ByVal panel As FlowLayoutPanel, ByVal buttons() As Control)
+            For Each b As Control In buttons
                 b.AutoSize = True
             Next
-            groupPanel.Controls.AddRange(buttons)
+            panel.Controls.AddRange(buttons)
         End Sub
 
         Friend ReadOnly Property Images() As ImageList

@@ -18,7 +18,7 @@ Namespace EScroSVNew
                 Me.Flag = flag
             End Sub
 
-            ''' <summary>A ready filter (or a group name, all flags).</summary>
+            ''' <summary>A ready filter.</summary>
             Public Sub New(ByVal filter As String)
                 Me.Filter = filter
             End Sub
@@ -120,13 +120,7 @@ Namespace EScroSVNew
         Public Function GetWhere(ByVal ParamArray parameters() As ReadCodeQueryParameter) As String
             Dim parts As New List(Of String)
             For Each p As ReadCodeQueryParameter In parameters
-                If p.Filter Is Nothing Then
-                    parts.Add(GetWhere(p.Name, p.Flag))
-                ElseIf Find(False, p.Filter).Count > 0 Then
-                    parts.Add(GetWhere(p.Filter))
-                Else
-                    parts.Add(p.Filter)
-                End If
+                parts.Add(If(p.Filter, GetWhere(p.Name, p.Flag)))
             Next
             If parts.Count = 0 Then Return NeverTrue
             Return "(" & String.Join(" OR ", parts) & ")"

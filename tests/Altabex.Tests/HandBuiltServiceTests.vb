@@ -5,12 +5,6 @@
 ''' </summary>
 Public Class HandBuiltServiceTests
 
-    ''' <summary>A trigger event, also among the patient's events as the extract loader puts it.</summary>
-    Private Shared Sub Trigger(ByVal form As AltabexMain, ByVal key As String, ByVal code As String, ByVal d As Date, Optional ByVal sex As String = "F")
-        AddEvent(form, key, code, d)
-        AddPatient(form, key, code, d, , sex)
-    End Sub
-
     ''' <summary>The form with only that service ticked and its hand-built services built.</summary>
     Private Shared Function WithService(ByVal key As String) As AltabexMain
         Dim form As AltabexMain = NewMainForm(key)
@@ -241,12 +235,12 @@ Public Class HandBuiltServiceTests
     Public Sub SexualHealthPaysOnceForAClosedEpisodeMeetingEveryCriterion()
         Dim form As AltabexMain = WithService("SexualHealth")
         Dim d As Date = SVToolMain.startOfYear.AddDays(10)
-        Trigger(form, "1", "9kF..", d, "M")
+        Trigger(form, "1", "9kF..", d, sex:="M")
         For Each code As String In New String() {"11Z..", "115Z.", "9b05.", "65X..", "8D75.", "6B...", "9bG..", "6827.", "4389.", "4JLA.", "4JK9."}
             AddEvent(form, "1", code, d.AddDays(2))
         Next
         AddEvent(form, "1", "9kF0.", d.AddDays(15))
-        Trigger(form, "2", "9kF..", d, "F")
+        Trigger(form, "2", "9kF..", d, sex:="F")
         AddEvent(form, "2", "11Z..", d.AddDays(2))
 
         Run(form)

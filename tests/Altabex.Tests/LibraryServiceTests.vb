@@ -9,10 +9,10 @@ Public Class LibraryServiceTests
     Public Sub AlcoholBIClaimsScreeningAndBriefInterventionAndFailsAMissingFAST()
         Dim form As AltabexMain = NewMainForm("Alcohol Brief Interventions")
         Dim d As Date = SVToolMain.AuditStart.AddDays(5)
-        Presentation(form, "1", "9k16.", d, "Score: 5")
+        Trigger(form, "1", "9k16.", d, "Score: 5")
         AddEvent(form, "1", "9k1A.", d.AddDays(1))
-        Presentation(form, "2", "9O13.", d)
-        Presentation(form, "3", "9k16.", d, "Score: 0 - 2")
+        Trigger(form, "2", "9O13.", d)
+        Trigger(form, "3", "9k16.", d, "Score: 0 - 2")
 
         Audit(form, form.AlcoholBI)
 
@@ -29,15 +29,15 @@ Public Class LibraryServiceTests
     Public Sub AlcoholUsersCountsTheYearsRegisterAndItsMoneyWithoutClaims()
         Dim form As AltabexMain = NewMainForm("Alcohol Users")
         Dim d As Date = SVToolMain.startOfYear
-        Presentation(form, "1", "9k1..", d.AddDays(1))
+        Trigger(form, "1", "9k1..", d.AddDays(1))
         For Each code As String In New String() {"E23..", "9NJ1.", "136V.", "661M."}
             AddEvent(form, "1", code, d.AddDays(2))
         Next
         AddEvent(form, "1", "661M.", d.AddDays(5))
         AddEvent(form, "1", "661M.", d.AddDays(8))
-        Presentation(form, "2", "9k1..", d.AddDays(1))
-        Presentation(form, "3", "9k1..", d.AddYears(-2))
-        Presentation(form, "4", "9k1..", d.AddYears(-2))
+        Trigger(form, "2", "9k1..", d.AddDays(1))
+        Trigger(form, "3", "9k1..", d.AddYears(-2))
+        Trigger(form, "4", "9k1..", d.AddYears(-2))
         AddEvent(form, "4", "9k12.", d.AddDays(-30))
 
         Audit(form, form.alcoholUsers)
@@ -56,11 +56,11 @@ Public Class LibraryServiceTests
     Public Sub AnticipatoryCareClaimsCareHomeAssessmentsAndExcludesPatientsDeductedBeforeTheYear()
         Dim form As AltabexMain = NewMainForm("ACPA/Poly/Care Home")
         Dim d As Date = SVToolMain.startOfYear
-        Presentation(form, "1", "13FX.", d.AddDays(1))
+        Trigger(form, "1", "13FX.", d.AddDays(1))
         AddEvent(form, "1", "8B3V.", d.AddDays(2))
         AddEvent(form, "1", "69D9.", d.AddDays(3))
-        Presentation(form, "2", "9b03.", d.AddDays(1))
-        Dim deducted As DataRow = Presentation(form, "3", "8B36.", d.AddYears(-1))
+        Trigger(form, "2", "9b03.", d.AddDays(1))
+        Dim deducted As DataRow = Trigger(form, "3", "8B36.", d.AddYears(-1))
         deducted("IsDeducted") = True
         deducted("DeductionDate") = d.AddDays(-10)
 
@@ -80,9 +80,9 @@ Public Class LibraryServiceTests
     Public Sub ChronicPainCountsTheRegisterAndReferralsOnOrAfterRegistration()
         Dim form As AltabexMain = NewMainForm("Chronic Pain")
         Dim d As Date = SVToolMain.AuditStart.AddDays(10)
-        Presentation(form, "1", "R00zC", d)
+        Trigger(form, "1", "R00zC", d)
         AddEvent(form, "1", "8H69.", d.AddDays(5))
-        Presentation(form, "2", "R00zC", d)
+        Trigger(form, "2", "R00zC", d)
         AddEvent(form, "2", "8H69.", d.AddDays(-1))
 
         Audit(form, form.Pain)
@@ -125,12 +125,12 @@ Public Class LibraryServiceTests
     Public Sub DiabetesClaimsAFullScreeningAndFailsEachMissingOrStaleItem()
         Dim form As AltabexMain = NewMainForm("Diabetes")
         Dim diagnosed As Date = SVToolMain.startOfYear.AddYears(-3)
-        Presentation(form, "1", "C10F.", diagnosed)
+        Trigger(form, "1", "C10F.", diagnosed)
         For Each code As String In New String() {"9i21.", "22K..", "2469.", "42W5.", "137S.", "451F.", "44PH.", "46N4.", "24EB.", "29BB.", "2G5E.", "66AR.", "136V.", "46N1.", "66A4.", "66AP."}
             AddEvent(form, "1", code, SVToolMain.AuditEnd.AddDays(-1))
             AddEvent(form, "1", code, SVToolMain.AuditEnd.AddMonths(-6))
         Next
-        Presentation(form, "2", "C10E.", diagnosed)
+        Trigger(form, "2", "C10E.", diagnosed)
         AddEvent(form, "2", "66AQ.", SVToolMain.AuditEnd.AddMonths(-16))
 
         Audit(form, form.Diabetes)
@@ -175,8 +175,8 @@ Public Class LibraryServiceTests
         Dim form As AltabexMain = NewMainForm("ACPA/Poly/Care Home")
         form.ShowErrors.Checked = True
         Dim d As Date = SVToolMain.startOfYear
-        Presentation(form, "1", "13FX.", d.AddDays(1))("IsDeducted") = DBNull.Value
-        Presentation(form, "2", "13FX.", d.AddDays(1))
+        Trigger(form, "1", "13FX.", d.AddDays(1))("IsDeducted") = DBNull.Value
+        Trigger(form, "2", "13FX.", d.AddDays(1))
         AddEvent(form, "2", "8B3V.", d.AddDays(2))
         AddEvent(form, "2", "69D9.", d.AddDays(3))
 
@@ -230,12 +230,6 @@ Public Class LibraryServiceTests
 #End Region
 
 #Region "Helpers"
-    ''' <summary>A trigger event of a patient, also among the patient's events (the loader puts it in both).</summary>
-    Private Shared Function Presentation(ByVal form As SVToolMain, ByVal patientKey As String, ByVal readCode As String, ByVal startDate As Date, Optional ByVal value As String = "") As DataRow
-        AddEvent(form, patientKey, readCode, startDate, value)
-        Return AddPatient(form, patientKey, readCode, startDate)
-    End Function
-
     ''' <summary>The service's audit on the form's practice data, as the run's worker does it; then its tree.</summary>
     Private Shared Sub Audit(ByVal form As SVToolMain, ByVal service As EnhancedService)
         EnhancedService._MainDataSet = form.RcData
@@ -252,14 +246,7 @@ Public Class LibraryServiceTests
 
     ''' <summary>The root node of that text in the tree on the service's tab, Nothing when there is none.</summary>
     Private Shared Function Root(ByVal service As EnhancedService, ByVal text As String) As TreeNode
-        Dim pending As New Queue(Of Control)
-        pending.Enqueue(service.getTab())
-        While Not TypeOf pending.Peek() Is TreeView
-            For Each child As Control In pending.Dequeue().Controls
-                pending.Enqueue(child)
-            Next
-        End While
-        For Each node As TreeNode In CType(pending.Peek(), TreeView).Nodes
+        For Each node As TreeNode In HandBuiltServiceTests.TreeOf(service.getTab()).Nodes
             If node.Text = text Then Return node
         Next
         Return Nothing

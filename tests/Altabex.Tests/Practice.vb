@@ -54,6 +54,13 @@ Public Module Practice
         Return t
     End Function
 
+    ''' <summary>A trigger event, also among the patient's events (the extract loader puts it in both); returns the Triggers row.</summary>
+    Public Function Trigger(ByVal form As SVToolMain, ByVal patientKey As String, ByVal readCode As String, ByVal startDate As Date,
+                            Optional ByVal value As String = "", Optional ByVal sex As String = "F") As DataRow
+        AddEvent(form, patientKey, readCode, startDate, value)
+        Return AddPatient(form, patientKey, readCode, startDate, , sex)
+    End Function
+
     ''' <summary>An event of a patient (a ReadCodes row): value is the meaning extension or CR value.</summary>
     Public Sub AddEvent(ByVal form As SVToolMain, ByVal patientKey As String, ByVal readCode As String, ByVal startDate As Date,
                         Optional ByVal value As String = "", Optional ByVal source As String = "Read code")
