@@ -69,7 +69,8 @@ Namespace EScroSVNew
         ''' </summary>
         Public Function sendEmail(ByVal toAddr As String, ByVal subject As String, ByVal body As String, ByVal attachment As String, ByVal attachment2 As String) As Boolean
             Try
-                Using mail As New System.Net.Mail.MailMessage(If(UserEmail <> "", UserEmail, "sv-tool@localhost"), toAddr, subject, body), client As New System.Net.Mail.SmtpClient
+                ' The attachments are released as the Using ends (Mono's MailMessage.Dispose leaves their files open).
+                Using mail As New System.Net.Mail.MailMessage(If(UserEmail <> "", UserEmail, "sv-tool@localhost"), toAddr, subject, body), client As New System.Net.Mail.SmtpClient, attachments As System.Net.Mail.AttachmentCollection = mail.Attachments
                     For Each file As String In New String() {attachment, attachment2}
                         If file <> "" Then mail.Attachments.Add(New System.Net.Mail.Attachment(file))
                     Next

@@ -146,12 +146,10 @@ Public Class RunTests
     End Sub
 
     ''' <summary>
-    ''' Submit after a month run, by the Outlook route: the submission file (practice header, the
-    ''' claim) and the saved mail to the CHP with it and the basket file attached (hi_basket_audit's
-    ''' OleDb connection cannot be made under Mono, so the basket holds no rows).
+    ''' A month run of DVT with the settings the Settings page keeps for the Outlook route (the
+    ''' mail is saved as an .eml file in Folder), then test on the form.
     ''' </summary>
-    <Fact>
-    Public Sub SubmitWritesTheSubmissionFileAndSavesTheMail()
+    Private Sub AfterAMonthRun(ByVal test As Action(Of AltabexMain))
         KeepingSettings(Sub()
             ' The basket audit reloads the settings (GetRegistry): they are kept as the Settings page keeps them.
             Using key As Microsoft.Win32.RegistryKey = SVToolMain.SettingsKey()
@@ -163,17 +161,35 @@ Public Class RunTests
             Dim form As AltabexMain = NewMainForm("DVT")
             DvtAndCopd(SVToolMain.AuditEnd)
             Run(form, Sub() form.InitAudit(""))
+            test(form)
+        End Sub)
+    End Sub
 
-            ' sendSubmission confirms with a MessageBox: closed once it is up.
-            Dim closer As New Timer With {.Interval = 100}
-            AddHandler closer.Tick, Sub()
-                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                            box.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
-            form.sendSubmission()
+    ''' <summary>Calls send, closing each MessageBox it confirms with once it is up.</summary>
+    Private Shared Sub ClosingMessageBoxes(ByVal send As Action)
+        Dim closer As New Timer With {.Interval = 100}
+        AddHandler closer.Tick, Sub()
+                                    For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                        box.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Try
+            send()
+        Finally
             closer.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Submit after a month run, by the Outlook route: the submission file (practice header, the
+    ''' claim) and the saved mail to the CHP with it and the basket file attached (hi_basket_audit's
+    ''' OleDb connection cannot be made under Mono, so the basket holds no rows).
+    ''' </summary>
+    <Fact>
+    Public Sub SubmitWritesTheSubmissionFileAndSavesTheMail()
+        AfterAMonthRun(Sub(form)
+            ClosingMessageBoxes(AddressOf form.sendSubmission)
 
             Dim month As String = SVToolMain.AuditEnd.ToString("MMM_yy")
             Dim file As String = IO.Path.Combine(Folder, "Submission_P99_" & month & ".xml")
@@ -185,6 +201,25 @@ Public Class RunTests
             Assert.Contains("Subject: TalriVik Monthly Submission", mail)
             Assert.Contains("filename=" & IO.Path.GetFileName(file), mail)
             Assert.Contains("filename=BasketAudit_P99_" & month & ".escro", mail)
+        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' File > Send period summary after a Submit: the submission file is written again (the
+    ''' Submit's mail has let it go) and the summary mail, with the service summary in its body and
+    ''' no attachment, is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub PeriodSummaryAfterASubmitSavesTheSummaryMail()
+        AfterAMonthRun(Sub(form)
+            ClosingMessageBoxes(Sub()
+                                    form.sendSubmission()
+                                    form.SendPeriodSummary()
+                                End Sub)
+
+            Dim mail As String = IO.Directory.GetFiles(Folder, "*.eml").Select(AddressOf IO.File.ReadAllText).Single(Function(m) m.Contains("Subject: TalriVik Period summary Submission from"))
+            Assert.Contains(form.dvt.Summary, mail)
+            Assert.DoesNotContain("filename=", mail)
         End Sub)
     End Sub
 
