@@ -41,7 +41,7 @@ Module PolyExtract
         Dim Command As OleDb.OleDbCommand = New OleDb.OleDbCommand(scripts, connection)
         Command.CommandTimeout = 60
 
-        Dim rdr As OleDb.OleDbDataReader
+        Dim rdr As OleDb.OleDbDataReader = Nothing
         Dim rDate As Date
 
         Try
@@ -101,6 +101,8 @@ Module PolyExtract
             success = False
 
             MsgBox("5 " & ex.Message.ToString, MsgBoxStyle.OkOnly)
+        Finally
+            If rdr IsNot Nothing AndAlso Not rdr.IsClosed Then rdr.Close()
         End Try
         Return success
     End Function
