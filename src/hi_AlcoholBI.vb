@@ -462,9 +462,9 @@ Public Class hi_AlcoholBI
                                 SVToolMain.addNode(pres, 0, "Alcohol Screening", "", "", Color.Blue, Nothing)
                                 ' The order of precedence is declined, then other agency, then
                                 ' FAST. Each later search runs only when no earlier one matched.
-                                ' None of the three searches has an upper date limit, so a record
-                                ' after CycleEnd, even one inside a later presentation, still
-                                ' settles this cycle.
+                                ' The declined and other agency searches have no upper date
+                                ' limit, so such a record after CycleEnd, even one inside a later
+                                ' presentation, still settles this cycle. FAST ends at CycleEnd.
                                 For s As Integer = 0 To ScreenDeclined.Length - 1
                                     Dim record As DataRow = ScreenDeclined(s)
                                     If CDate(record.Item("StartDate")).Date >= treatcycle Then
@@ -490,7 +490,7 @@ Public Class hi_AlcoholBI
                                 If (PresCycle.ScreeningByOther = False And PresCycle.ScreeningDeclined = False) Then
                                     For f As Integer = 0 To FAST.Length - 1
                                         Dim record As DataRow = FAST(f)
-                                        If CDate(record.Item("StartDate")).Date >= treatcycle Then
+                                        If CDate(record.Item("StartDate")).Date >= treatcycle And CDate(record.Item("StartDate")).Date <= CycleEnd Then
                                             Dim value As String = record.Item("Value")
                                             ' Banded results are stored as the lowest score of
                                             ' their band (0, 3 or 8). FASTpositive tests > 2, so
@@ -765,7 +765,7 @@ Public Class hi_AlcoholBI
                     Next
                     User.Item("Included") = EligiblePatient
                     ' AwaitingBI and LastScreen follow the latest presentation only.
-                    If Cycles(Cycles.Count - 1).AwaitingBI = True Then
+                    If Cycles.Count > 0 AndAlso Cycles(Cycles.Count - 1).AwaitingBI = True Then
                         User.Item("AwaitingBI") = True
                         User.Item("LastScreen") = Cycles(Cycles.Count - 1).CycleStart
                     End If
