@@ -456,13 +456,13 @@ Public Class hi_AlcoholBI_New
                     'If screening by other agency and screening declined were not found look for an FAST score result
                     If Not cyclePresentation.ScreeningByOther And Not cyclePresentation.ScreeningDeclined Then
                         ' FAST is read only when neither a decline nor other-agency screening
-                        ' matched. The check is on or after the presentation date, with no check
-                        ' against the cycle end.
+                        ' matched. The check is on or after the presentation date and not after
+                        ' the cycle end.
                         For loopCount = 0 To FASTscreen.Length - 1
                             Dim fast As DataRow = FASTscreen(loopCount)
                             lodJabDate = CDate(fast("StartDate"))
                             Dim nowFast As Date = lodJabDate.Date
-                            If nowFast >= lodTrip Then
+                            If nowFast >= lodTrip And nowFast <= lodNexTrip Then
                                 Dim val As String = fast("Value")
                                 ' Banded results map to one representative score so that the > 2
                                 ' threshold in FASTpositive and BIIndicated holds. The band 0 - 2
