@@ -219,13 +219,13 @@ Public Class hi_AlcoholUsers
         End If
         PatientRow.Item("OnRegister") = Onregister
 
-        ' List1stServ is newest first, so this ends up holding the oldest continue date that
+        ' List1stServ is newest first, so this keeps the newest continue date that
         ' differs from ServiceStart. It stays at the default date when there is no extension.
         Latest1stServ = Nothing
         For Each servDate As Date In List1stServ
             If servDate <> ServiceStart Then
                 SVToolMain.addNode(ctrlnode, SVToolMain.TreeIcon.Blank, servDate.ToString("dd/MM/yyyy") & " - Enhanced Service Extended", "", "", Drawing.Color.DarkGray, Nothing)
-                Latest1stServ = servDate
+                If Latest1stServ = Nothing Then Latest1stServ = servDate
             End If
         Next
         ' With no extension, Latest1stServ stays at the default date. The ">= Latest1stServ" tests
@@ -341,9 +341,9 @@ Public Class hi_AlcoholUsers
                 PatientRow.Item("Criteria_Detox") = "Pass"
             Else
                 PatientRow.Item("Criteria_Detox") = "Fail"
-                ' An empty row set means the patient has never had counselling or detox recorded.
-                ' Otherwise the newest earlier date is shown.
-                If ptrows.Length = 0 Then
+                ' No record on or before sEnd means the patient has never had counselling or
+                ' detox recorded. Otherwise the newest earlier date is shown.
+                If LastDetox = Nothing Then
                     SVToolMain.addNode(ctrlnode, SVToolMain.TreeIcon.Blank, "In-house Counselling / Detoxification - not recorded", "Not recorded ever.", _
                                                "Counselling / Detoxification", Drawing.Color.Red, DetoxNode)
                 Else
