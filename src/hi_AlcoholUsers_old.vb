@@ -496,7 +496,7 @@ Public Class hi_AlcoholUsers_old
           datrange = datrange & " and ended on " & EndDate.ToString("dd/MM/yyyy")
         End If
 
-        If rcrows.Length = 0 Then
+        If detoxRealpassdate = Nothing Then
           addNode(node, TreeIcon.Cross, "In-house Counselling / Detoxification - not recorded", _
                 "No result recorded ever." & vbNewLine & datrange, _
                 "Counselling / Detoxification", Color.Red, detoxnode)
@@ -819,7 +819,6 @@ Public Class hi_AlcoholUsers_old
             EndDate = AuditEnd
           Else
             EndDate = completionDate
-            counts.CompletedThisYear.Incriment(1)
           End If
           Dim cri As debugCriteria
 
