@@ -535,7 +535,7 @@ Public Class hi_AntiCoagulation
                         'only counts one dom visit per date, not more than one.
                         readcodedata = temptable.Select(ReadCodes.GetWhere("Domiciliary"), "StartDate DESC")
                         For Each readcoderow In readcodedata
-                            VisitDate = readcoderow("StartDate")
+                            VisitDate = CDate(readcoderow("StartDate")).Date
                             ' Only visits between EndDate and AuditEnd, inclusive, are shown or
                             ' counted.
                             If VisitDate >= EndDate And VisitDate <= SVToolMain.AuditEnd Then
@@ -736,6 +736,10 @@ Public Class hi_AntiCoagulation
                     End If
                 Next
             End If
+            If Not DoDateAudit.pass And String.IsNullOrEmpty(DoDateAudit.failReason) Then
+                SVToolMain.addNode(NodeName, SVToolMain.TreeIcon.first, Subject & " not recorded", "No result recorded on or before " & EndDate.ToString("dd/MM/yyyy") & ControlChars.NewLine & failToolTip, Subject, Drawing.Color.Red, Nothing)
+                DoDateAudit.failReason = "No result recorded on or before " & EndDate.ToString("dd/MM/yyyy") & ". " & failToolTip
+            End If
         Else
             'the last date details available are only valid for speed.
             'if last date out of period set the reason as to why for the annonymous high risk/decison method field
@@ -915,6 +919,7 @@ Public Class hi_AntiCoagulation
                             If testDate > LabelDate Then
                                 EarlyLabelData = testDate
                                 earlyReadCode = readcoderow("ReadCode")
+                                OnRegister = False
                             Else
                                 Exit For
                             End If
