@@ -291,6 +291,7 @@ Public Class hi_AntiCoagulation_old
                     ' *** otherwise just leave it be                                                                                                          ***
                     ' ******************************************************************************************************************************************
                     Criteria = 0                    'reset points counter
+                    AuditBirthday = Nothing
                     ' A null surname, forename or birth date fails the conversion here. The catch
                     ' block then lists the patient under Unhandled Errors.
                     Dim surname As String = StrConv(PatientRow("Surname"), VbStrConv.ProperCase)
@@ -608,7 +609,7 @@ Public Class hi_AntiCoagulation_old
                         ' DomCount for every included patient, whether the patient passes or
                         ' fails.
                         For Each row As DataRow In ServiceRows
-                            Dim DomDate As Date = row.Item("StartDate")
+                            Dim DomDate As Date = CDate(row.Item("StartDate")).Date
                             'If our read code has taken place since the start of the audit:
                             If DomDate >= StartOfAudit And DomDate <= SVToolMain.AuditEnd Then
                                 'is it the first read code that we have encoutered?
@@ -815,6 +816,7 @@ Public Class hi_AntiCoagulation_old
                             If LMSDateOnly > LastLMCDate Then
                                 StoppedAfterLastStart = LMSDateOnly
                                 subsequentReadCode = r.Item("ReadCode")
+                                LastStopChecked = False
                             Else
                                 Exit For
                             End If
@@ -914,16 +916,16 @@ Public Class hi_AntiCoagulation_old
                     DebugScript(patientScripts, debugCase, "BNFCode Like '0208%'", "Payment Criteria 2: Warfarin Script", SVToolMain.startOfYear, AuditFinishDate)
 
                     'everyone must have had one target INR since the start on warfarin
-                    DebugDate(codes, debugCase, ReadCodes.GetWhere("TargetINR"), "Payment Criteria 3: Target INR", LastLMCDate, AuditFinishDate)
+                    DebugDate(codes, debugCase, ReadCodes.GetWhere("TargetINR"), "Payment Criteria 3: Target INR", convertedToWarfarinDate, AuditFinishDate)
 
                     'everyone must have had one warfarin duration recorded since they started warfarin
-                    DebugDate(codes, debugCase, ReadCodes.GetWhere("Duration"), "Payment Criteria 4: Duration", LastLMCDate, AuditFinishDate)
+                    DebugDate(codes, debugCase, ReadCodes.GetWhere("Duration"), "Payment Criteria 4: Duration", convertedToWarfarinDate, AuditFinishDate)
 
                     'everyone must have one many or fewer potential warfarin diagnoses ever. 
                     DebugDate(codes, debugCase, ReadCodes.GetWhere("Diagnosis"), "Payment Criteria 5: Diagnosis", Nothing, SVToolMain.AuditEnd)
 
                     'everyone must have had an entry existing for therapy.
-                    DebugDate(codes, debugCase, ReadCodes.GetWhere("TherapyRec"), "Payment Criteria 6: Given Anti-coagulation therapy record", LastLMCDate, AuditFinishDate)
+                    DebugDate(codes, debugCase, ReadCodes.GetWhere("TherapyRec"), "Payment Criteria 6: Given Anti-coagulation therapy record", convertedToWarfarinDate, AuditFinishDate)
                 End If
 
             Next
@@ -993,6 +995,10 @@ Public Class hi_AntiCoagulation_old
                         Exit For
                     End If
                 Next
+            End If
+            If Not ReturnObject.pass And String.IsNullOrEmpty(ReturnObject.failReason) Then
+                SVToolMain.addNode(NodeName, 13, Subject & " not recorded", "No result recorded on or before " & EndDate.ToString("dd/MM/yyyy") & vbCrLf & failToolTip, Subject, Color.Red, Nothing)
+                ReturnObject.failReason = "No result recorded on or before " & EndDate.ToString("dd/MM/yyyy") & ". " & failToolTip
             End If
         Else
             ' No matching record of any date gives a fail with a reason for the fails list.
