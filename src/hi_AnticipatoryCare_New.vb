@@ -294,7 +294,7 @@ Public Class hi_AnticipatoryCare_New
                 Next
                 ' After the ascending loop, ACPADate holds the latest ACPA date, which is before
                 ' startOfYear whenever this branch runs.
-                If Not IncludedACPA Then addNode(ACPA, SVToolMain.TreeIcon.symbol_noWork, ACPADate.ToString("dd/MM/yyyy") & " - ACPA previous period", "Read code: " & rEvents(0).Readcode, "ACPA previous period", Drawing.Color.DarkGray)
+                If Not IncludedACPA Then addNode(ACPA, SVToolMain.TreeIcon.symbol_noWork, ACPADate.ToString("dd/MM/yyyy") & " - ACPA previous period", "Read code: " & rEvents(rEvents.Length - 1).Readcode, "ACPA previous period", Drawing.Color.DarkGray)
                 ' Resuscitation status is set and counted only for patients with an ACPA code.
                 rEvents = prrcs.Select(readcodes.GetWhere("resus"), "StartDate DESC")
                 If rEvents.Length > 0 Then
