@@ -231,10 +231,10 @@ Public Class hi_Depression
             eScompletePaymentGeneral = ServiceName & " - Lower"
         ElseIf CHP = "South East" Then
             PaymentSpec = PaymentHigherSouthEast
-            PaymentSpec = PaymentLowerSouthEast
+            PaymentGeneral = PaymentLowerSouthEast
         Else
             PaymentSpec = PaymentHigherNorth
-            PaymentSpec = PaymentLowerNorth
+            PaymentGeneral = PaymentLowerNorth
         End If
 
         Dim StartTime As DateTime = Now
