@@ -895,7 +895,7 @@ Public Class hi_Depression_old
                                 str1 = "Recorded during current episode of care - Lower payment"
                             End If
 
-                            .addEvent(CTActiveRcd, greenRC.StartDate, "", greenRC.Source, str1)
+                            .addEvent(greenRC.Readcode, greenRC.StartDate, "", greenRC.Source, str1)
                         Next
                     End With
                 ElseIf SVToolMain.CHP = "North" And SVToolMain.AuditEnd >= CDate("2010/04/01") Then
