@@ -399,6 +399,7 @@ Partial Public Class hi_Diabetes
                     groupCount.ScrFootPulse.Incriment(1)
                 Else
                     AddFail("Screening: Foot screening: Foot pulses", Result.FailReason, PatientRow)
+                    FootFailReason = "Foot pulses"
                 End If
 
                 Result = DoDateAudit("Foot sensation", FifteenStart, AuditEnd, FootScreen, PatientsReadcodes, readcodes.GetWhere("FootSens"), False, True)
@@ -410,6 +411,8 @@ Partial Public Class hi_Diabetes
                     groupCount.ScrFootSensation.Incriment(1)
                 Else
                     AddFail("Screening: Foot screening: Foot sensation", Result.FailReason, PatientRow)
+                    If FootFailReason <> "" Then FootFailReason &= vbCrLf
+                    FootFailReason &= "Foot sensation"
                 End If
                 Result = DoDateAudit("Foot risk status", FifteenStart, AuditEnd, FootScreen, PatientsReadcodes, readcodes.GetWhere("FootRisk"), False, True)
                 If LastFootScreen = Nothing Or Result.ResultDate > LastFootScreen Then LastFootScreen = Result.ResultDate
@@ -418,6 +421,8 @@ Partial Public Class hi_Diabetes
                     groupCount.ScrFootRisk.Incriment(1)
                 Else
                     AddFail("Screening: Foot screening: Foot risk status", Result.FailReason, PatientRow)
+                    If FootFailReason <> "" Then FootFailReason &= vbCrLf
+                    FootFailReason &= "Foot risk status"
                 End If
 
                 If LastFootScreen = Nothing Then
@@ -506,7 +511,7 @@ Partial Public Class hi_Diabetes
                 If readcodeRows.Length > 0 Then
                     aceRaes.ResultDate = CDate(readcodeRows(0)("StartDate")).Date
                     aceRaes.ReadCode = CStr(readcodeRows(0)("ReadCode"))
-                    If aceRaes.ResultDate >= FifteenStart Then
+                    If aceRaes.ResultDate >= FifteenStart And aceRaes.ResultDate <= AuditEnd Then
                         aceRaes.pass = True
                         aceRaes.ResultNode = addNode(PatientNode, TreeIcon.valid_date, aceRaes.ResultDateString & " - Treated with " & readcodes.GetDescription(aceRaes.ReadCode), "Read code: " & aceRaes.ReadCode, "ACE/A2", Color.DarkGreen, Nothing)
                     End If
@@ -528,6 +533,8 @@ Partial Public Class hi_Diabetes
                     readcodeRows = PatientsReadcodes.Select(readcodes.GetWhere("A2not"), "StartDate DESC")
                     If readcodeRows.Length > 0 Then
                         Dim daterecorded As Date = CDate(readcodeRows(0)("StartDate")).Date
+                        a2raes.ResultDate = daterecorded
+                        a2raes.ReadCode = CStr(readcodeRows(0)("ReadCode"))
                         If daterecorded >= FifteenStart And daterecorded <= AuditEnd Then
                             a2raes.pass = True
                             a2raes.ResultNode = addNode(AceNode, TreeIcon.valid_date, daterecorded.ToString("dd/MM/yyyy") & " - Angiotensin II antagonist " & readcodes.GetDescription(CStr(readcodeRows(0)("ReadCode"))), "Read code: " & readcodeRows(0)("ReadCode"), "Reason for not using Angiotensin II antagonist", Color.DarkGreen, Nothing)
