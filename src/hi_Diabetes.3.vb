@@ -60,7 +60,7 @@ Partial Public Class hi_Diabetes
                 .AddSummary("Percentage of outcomes passed", outcomesPerc, 0.55D)
                 ' This note only appears when the uplift actually raised the capped rate. There is
                 ' nothing to show if the uplift is zero or the rate is already 100%.
-                If uplifted > outcomesPerc Then .AddSummary("CIC adjustment", outcomesPerc + uplift, 0.55D, _
+                If uplifted > outcomesPerc Then .AddSummary("CIC adjustment", uplifted, 0.55D, _
                     "Confidence Interval Correction" & vbNewLine & vbNewLine & "Due to the small number of insulin dependant patients in your practice an adjustment of +" & _
                     (uplift * 100).ToString("0") & "%" & vbNewLine & _
                     "has been applied to your achieved percentage of outcomes to compensate for any statistical" & vbNewLine & _
@@ -209,7 +209,8 @@ Partial Public Class hi_Diabetes
                     For Each script As DataRow In insulin
                         Dim dateIssued As Date = CDate(script("DateIssued"))
                         Dim resultComment As String = ""
-                        If dateIssued <> mostRecent Then
+                        If mostRecent = Nothing Then
+                            mostRecent = dateIssued
                             If dateIssued >= SVToolMain.AuditEnd.AddMonths(-6) Then resultComment = "Current insulin script"
                         End If
                         insC.addEvent(CStr(script("BNFcode")), dateIssued, "", "Script", resultComment)
