@@ -332,9 +332,9 @@ Partial Public Class hi_Diabetes
       ' The Value column must be present and non-null here, because the cast to String fails on
       ' DBNull.
       result.value = CType(rows(0).Item("Value"), String)
-      ' All rows fall on one date, so the 4 to 8 month check is skipped and only the first row
-      ' decides.
-      If result.ResultDate = CType(rows(rows.GetUpperBound(0)).Item("StartDate"), Date).Date Then  'The first result
+      ' All rows fall on one date, or NewThisYear is set, so the 4 to 8 month check is skipped and
+      ' only the first row decides.
+      If result.ResultDate = CType(rows(rows.GetUpperBound(0)).Item("StartDate"), Date).Date Or NewThisYear Then  'The first result
         For Each row As DataRow In rows
           Dim r As Date = CType(row.Item("StartDate"), Date).Date
           Dim comment As String = ""
@@ -344,6 +344,7 @@ Partial Public Class hi_Diabetes
             If Not passed Then
               passed = True
               result.pass = True
+              debugC.passed = True
               comment = "Passed: Most recent result, only one required"
             End If
           Else
