@@ -154,7 +154,6 @@ Partial Public Class hi_Diabetes
                     lowerPaymentRange = " (band 40-59%)"
                 Else
                     lowerPaymentRange = " (band <40%)"
-                    ReturnString += vbCrLf & "Patients not on insulin: £0.00"
                 End If
                 ReturnString += vbCrLf & "Patients not on insulin" & lowerPaymentRange & ": £" + PaymentsNotOnInsulin.ToString("F2")
             Else
