@@ -1073,6 +1073,7 @@ Public Class hi_Diabetes_new
                     patient.ScrFootPulse.Incriment(1)
                 Else
                     AddFail("Screening: Foot screening: Foot pulses", ret.FailReason, PatientRow)
+                    FailReason &= If(FailReason = "", "", Chr(13) & Chr(10)) & "Foot pulses"
                 End If
                 'Foot Sensation
                 ret = DoDateAudit("Foot sensation", start15, AuditEnd, footNode, PatientsReadcodes, readcodes.GetWhere("FootSens"), False, True)
@@ -1085,6 +1086,7 @@ Public Class hi_Diabetes_new
                     patient.ScrFootSensation.Incriment(1)
                 Else
                     AddFail("Screening: Foot screening: Foot sensation", ret.FailReason, PatientRow)
+                    FailReason &= If(FailReason = "", "", Chr(13) & Chr(10)) & "Foot sensation"
 
                 End If
                 'Foot Risk Status
@@ -1095,6 +1097,7 @@ Public Class hi_Diabetes_new
                     patient.ScrFootRisk.Incriment(1)
                 Else
                     AddFail("Screening: Foot screening: Foot risk status", ret.FailReason, PatientRow)
+                    FailReason &= If(FailReason = "", "", Chr(13) & Chr(10)) & "Foot risk status"
                 End If
                 If footNodeDate = Nothing Then
                     NextResultDate = Now.AddMonths(-1)
@@ -1206,9 +1209,9 @@ Public Class hi_Diabetes_new
                 If diags.Length > 0 Then
                     ACEpresc.ResultDate = CDate(diags(0)("StartDate")).Date
                     ACEpresc.ReadCode = CStr(diags(0)("ReadCode"))
-                    ' Only the most recent ACE/A2 code is checked, and it must be dated on or
-                    ' after FifteenStart.
-                    If ACEpresc.ResultDate >= FifteenStart Then
+                    ' Only the most recent ACE/A2 code is checked, and it must be dated from
+                    ' FifteenStart to AuditEnd.
+                    If ACEpresc.ResultDate >= FifteenStart And ACEpresc.ResultDate <= AuditEnd Then
                         ACEpresc.pass = True
                         ACEpresc.ResultNode = addNode(pNode, 12, ACEpresc.ResultDateString & " - Treated with " & readcodes.GetDescription(ACEpresc.ReadCode), "Read code: " & ACEpresc.ReadCode, "ACE/A2", Drawing.Color.DarkGreen, Nothing)
                     End If
@@ -1232,6 +1235,8 @@ Public Class hi_Diabetes_new
                     diags = PatientsReadcodes.Select(readcodes.GetWhere("A2not"), "StartDate DESC")
                     If diags.Length > 0 Then
                         Dim CheckDate As Date = CDate(diags(0)("StartDate")).Date
+                        A2not.ResultDate = CheckDate
+                        A2not.ReadCode = CStr(diags(0)("ReadCode"))
                         If CheckDate >= FifteenStart And CheckDate <= AuditEnd Then
                             A2not.pass = True
                             A2not.ResultNode = addNode(aceNode, 12, CheckDate.ToString("dd/MM/yyyy") & " - Angiotensin II antagonist " & readcodes.GetDescription(CStr(diags(0)("ReadCode"))), "Read code: " & diags(0)("ReadCode"), "Reason for not using Angiotensin II antagonist", Drawing.Color.DarkGreen, Nothing)
@@ -1997,10 +2002,10 @@ Public Class hi_Diabetes_new
             ret.ReadCode = CStr(rRows(0)("ReadCode"))
             ret.value = CStr(rRows(0)("Value"))
 
-            ' When every entry falls on one date, the newest row decides: it passes if on or after
-            ' FifteenStart or if NewThisYear is set. The remaining rows are listed without a
-            ' comment.
-            If result_date = CDate(rRows(rRows.GetUpperBound(0))("StartDate")).Date Then
+            ' When every entry falls on one date, or NewThisYear is set, the newest row decides:
+            ' it passes if on or after FifteenStart or if NewThisYear is set. The remaining rows
+            ' are listed without a comment.
+            If result_date = CDate(rRows(rRows.GetUpperBound(0))("StartDate")).Date Or NewThisYear Then
                 For Each r_sMonthRes As DataRow In rRows
                     Dim RecDate As Date = CDate(r_sMonthRes("StartDate")).Date
                     debugComment = ""
@@ -2008,6 +2013,7 @@ Public Class hi_Diabetes_new
                         If Not Passed Then
                             Passed = True
                             ret.pass = True
+                            debug.passed = True
                             debugComment = "Passed: Most recent result, only one required"
                         End If
                     Else
