@@ -576,6 +576,7 @@ Public Class hi_DrugMisuse
                                 End If
                             Else
                                 ' Management plan reviews not recorded
+                                failed &= vbNewLine & "     Management Plan reviews"
                                 addNode(node, TreeIcon.fail, "Management Plan Reviewed - Not recorded", "No management plan reviews recorded" & vbNewLine & reviewsList, "Management plan reviews", Color.Red, Nothing)
                                 Dim reason As String
                                 If reviewCount = 1 Then
@@ -776,6 +777,7 @@ Public Class hi_DrugMisuse
                         If justDateRL > claimDate Then
                             stopDate = justDateRL
                             stopCode = readlink.Item("ReadCode")
+                            elegible = False
                         Else
                             Exit For
                         End If
