@@ -318,11 +318,12 @@ Public Class hi_IUCD_old
                     Dim currentPatient As IUCDpatient
                     If patientExists(PatientKey) Then
                         currentPatient = getPatient(PatientKey)
-                        ' This is set only when the patient key has already been met in an earlier
+                        ' This is cleared when the patient key has already been met in an earlier
                         ' AuditTable row.
-                        ar("FirstEntry") = True
+                        ar("FirstEntry") = False
                     Else
                         currentPatient = newPatient(PatientKey, Surname, foreName, CHInumber, DOB)
+                        ar("FirstEntry") = True
                     End If
 
                     Dim Audited As Boolean = False
