@@ -373,10 +373,9 @@ Public Class hi_MinorInjury
                     Next
 
                     InjuryName = ""
-                    ' Exact equality: only ReadCodes rows whose StartDate is midnight of the
-                    ' service date match, so an entry stored with a time of day on that date is
-                    ' not found.
-                    Dim Injuries = currentReadCodesTable.Select("StartDate = '" & ServiceDate & "'", "")
+                    ' Any ReadCodes row whose StartDate falls on the service date matches,
+                    ' whatever its time of day.
+                    Dim Injuries = currentReadCodesTable.Select("StartDate >= '" & ServiceDate & "' AND StartDate < '" & ServiceDate.AddDays(1) & "'", "")
                     Dim totalInjuries = Injuries.Length
                     Dim PassedES As Boolean = False
 
@@ -391,9 +390,8 @@ Public Class hi_MinorInjury
                             Dim ProblemDate As Date = StartDate.Date
 
                             ' InjuryName is overwritten for every row on the date, and Case Else
-                            ' blanks it. The name exported below is therefore that of the last
-                            ' row, possibly empty, while surv!InjuryName keeps the last diagnosis
-                            ' or referral name.
+                            ' blanks it. surv!InjuryName keeps the last diagnosis or referral
+                            ' name, and that is the name exported for a passed attendance.
                             InjuryName = ReadCodes.GetDescription(readCodeValue)
 
                             ' The case labels are lowercase, and Select Case compares strings
@@ -469,10 +467,9 @@ Public Class hi_MinorInjury
 
                         surv!Pass = True
                         counts.Incriment("passed")
-                        ' Exported whether the attendance passed or failed, with identical
-                        ' arguments.
+                        ' Exported whether the attendance passed or failed.
                         If YearEndAudit Then
-                            AddToExport(MainDataSet, surv, ServiceName & ": " & InjuryName, "", ServiceDate, "0", 0, 0)
+                            AddToExport(MainDataSet, surv, ServiceName & ": " & CStr(surv!InjuryName), "", ServiceDate, "0", 0, 0)
                         End If
 
                     Else

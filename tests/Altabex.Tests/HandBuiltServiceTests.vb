@@ -160,14 +160,16 @@ Public Class HandBuiltServiceTests
         AddEvent(form, "2", "8HC1.", d)
         Trigger(form, "3", "9kB0.", d)
         AddEvent(form, "3", "S550.", d.AddDays(-1))
+        Trigger(form, "4", "9kB0.", d)
+        AddEvent(form, "4", "S550.", d.AddHours(10))
 
         Run(form)
 
-        Assert.Equal({2, 2, 1}, {SVToolMain.claimCount, form.MinorInjury.Claims, form.MinorInjury.Fails})
+        Assert.Equal({3, 3, 1}, {SVToolMain.claimCount, form.MinorInjury.Claims, form.MinorInjury.Fails})
         Dim list As TreeNode = TreeOf(form.MinorInjury.getTab).Nodes(0)
-        Assert.Equal({d.ToString("dd/MM/yyyy") & " - Diagnosis: Ankle sprain", d.ToString("dd/MM/yyyy") & " - Referral: Refer to A. & E. department", "Missing diagnosis or referral"},
+        Assert.Equal({d.ToString("dd/MM/yyyy") & " - Diagnosis: Ankle sprain", d.ToString("dd/MM/yyyy") & " - Referral: Refer to A. & E. department", "Missing diagnosis or referral", d.ToString("dd/MM/yyyy") & " - Diagnosis: Ankle sprain"},
                      (From n As TreeNode In list.Nodes Select n.Nodes(0).Text).ToArray())
-        Assert.Contains("Number of Minor Injuries during this financial year: 3", form.ServiceSummary())
+        Assert.Contains("Number of Minor Injuries during this financial year: 4", form.ServiceSummary())
     End Sub
 
     ''' <summary>Also the consent flags: group 1 for incision, excision, injection; group 2 for implants.</summary>
