@@ -222,7 +222,8 @@ Public Class hi_MinorInjury_old
         ' Pass/Fail is the grouping shown first.
         radioBtnPass.Checked = True
         radioBtnFullList.Text = "Full A-Z List"
-        Tab.AddGroupButtons(radioBtnPass, radioBtnFullList)
+        radioBtnByInjury.Text = "By Injury Type"
+        Tab.AddGroupButtons(radioBtnPass, radioBtnFullList, radioBtnByInjury)
 
     End Sub
 
@@ -363,9 +364,9 @@ Public Class hi_MinorInjury_old
                         [single].ImportRow(newrow)
                     Next
                     Dim diagnosis As String = ""
-                    ' Keeps only this patient's codes from the consultation date. The time has
-                    ' been stripped from rowdate, so the match is by day.
-                    Dim theday() As DataRow = [single].Select("StartDate = '" & rowdate & "'", "")
+                    ' Keeps only this patient's codes from the consultation date, whatever their
+                    ' time of day.
+                    Dim theday() As DataRow = [single].Select("StartDate >= '" & rowdate & "' AND StartDate < '" & rowdate.AddDays(1) & "'", "")
                     Dim icount As Integer = theday.Length
                     Dim hasDiag As Boolean = False
                     If icount > 0 Then
@@ -696,43 +697,43 @@ Public Class hi_MinorInjury_old
         Tab.clearTree()
 
         ' First the passed criteria
-        Dim bruises As New TreeNode("Bruises (" & counts.GetCount("Bruises") & ")")
+        Dim bruises As New TreeNode("Bruises")
         bruises.ImageIndex = 12
         bruises.SelectedImageIndex = 12
-        Dim burns As New TreeNode("Burns (" & counts.GetCount("Burns") & ")")
+        Dim burns As New TreeNode("Burns")
         burns.ImageIndex = 12
         burns.SelectedImageIndex = 12
-        Dim dressings As New TreeNode("Dressings (" & counts.GetCount("Dressings") & ")")
+        Dim dressings As New TreeNode("Dressings")
         dressings.ImageIndex = 12
         dressings.SelectedImageIndex = 12
-        Dim eyeinjury As New TreeNode("Eye Injury (" & counts.GetCount("Ocular") & ")")
+        Dim eyeinjury As New TreeNode("Eye Injury")
         eyeinjury.ImageIndex = 12
         eyeinjury.SelectedImageIndex = 12
-        Dim foreignBodies As New TreeNode("Foreign Bodies (" & counts.GetCount("Foreign Bodies") & ")")
+        Dim foreignBodies As New TreeNode("Foreign Bodies")
         foreignBodies.ImageIndex = 12
         foreignBodies.SelectedImageIndex = 12
-        Dim Fractures As New TreeNode("Fractures (" & counts.GetCount("Fractures") & ")")
+        Dim Fractures As New TreeNode("Fractures")
         Fractures.ImageIndex = 12
         Fractures.SelectedImageIndex = 12
-        Dim headinjury As New TreeNode("Head Injury (" & counts.GetCount("Head Injury") & ")")
+        Dim headinjury As New TreeNode("Head Injury")
         headinjury.ImageIndex = 12
         headinjury.SelectedImageIndex = 12
-        Dim lacerations As New TreeNode("Lacerations (" & counts.GetCount("Lacerations") & ")")
+        Dim lacerations As New TreeNode("Lacerations")
         lacerations.ImageIndex = 12
         lacerations.SelectedImageIndex = 12
-        Dim minorDislocations As New TreeNode("Minor Dislocations (" & counts.GetCount("Dislocations") & ")")
+        Dim minorDislocations As New TreeNode("Minor Dislocations")
         minorDislocations.ImageIndex = 12
         minorDislocations.SelectedImageIndex = 12
-        Dim nonPenForeignBodies As New TreeNode("Non Penetrating Foreign Bodies (" & counts.GetCount("Non Pen. Foreign Bodies") & ")")
+        Dim nonPenForeignBodies As New TreeNode("Non Penetrating Foreign Bodies")
         nonPenForeignBodies.ImageIndex = 12
         nonPenForeignBodies.SelectedImageIndex = 12
-        Dim firstAid As New TreeNode("Non Simple Domestic First Aid (" & counts.GetCount("first aid") & ")")
+        Dim firstAid As New TreeNode("Non Simple Domestic First Aid")
         firstAid.ImageIndex = 12
         firstAid.SelectedImageIndex = 12
-        Dim suturing As New TreeNode("Suturing (" & counts.GetCount("Suturing") & ")")
+        Dim suturing As New TreeNode("Suturing")
         suturing.ImageIndex = 12
         suturing.SelectedImageIndex = 12
-        Dim trauma As New TreeNode("Trauma Head, Limbs or Feet (" & counts.GetCount("trauma") & ")")
+        Dim trauma As New TreeNode("Trauma Head, Limbs or Feet")
         trauma.ImageIndex = 12
         trauma.SelectedImageIndex = 12
 
@@ -788,22 +789,32 @@ Public Class hi_MinorInjury_old
         Next
 
         'Only show nodes for criteria which have results
-        If bruises.Nodes.Count > 0 Then Tab.addNode(bruises)
-        If burns.Nodes.Count > 0 Then Tab.addNode(burns)
-        If dressings.Nodes.Count > 0 Then Tab.addNode(dressings)
-        If eyeinjury.Nodes.Count > 0 Then Tab.addNode(eyeinjury)
-        If foreignBodies.Nodes.Count > 0 Then Tab.addNode(foreignBodies)
-        If Fractures.Nodes.Count > 0 Then Tab.addNode(Fractures)
-        If headinjury.Nodes.Count > 0 Then Tab.addNode(headinjury)
-        If lacerations.Nodes.Count > 0 Then Tab.addNode(lacerations)
-        If minorDislocations.Nodes.Count > 0 Then Tab.addNode(minorDislocations)
-        If nonPenForeignBodies.Nodes.Count > 0 Then Tab.addNode(nonPenForeignBodies)
-        If firstAid.Nodes.Count > 0 Then Tab.addNode(firstAid)
-        If suturing.Nodes.Count > 0 Then Tab.addNode(suturing)
-        If trauma.Nodes.Count > 0 Then Tab.addNode(trauma)
+        AddTypeGroup(bruises)
+        AddTypeGroup(burns)
+        AddTypeGroup(dressings)
+        AddTypeGroup(eyeinjury)
+        AddTypeGroup(foreignBodies)
+        AddTypeGroup(Fractures)
+        AddTypeGroup(headinjury)
+        AddTypeGroup(lacerations)
+        AddTypeGroup(minorDislocations)
+        AddTypeGroup(nonPenForeignBodies)
+        AddTypeGroup(firstAid)
+        AddTypeGroup(suturing)
+        AddTypeGroup(trauma)
 
         If bnfail.Nodes.Count > 0 Then Tab.addNode(bnfail)
 
+    End Sub
+
+    ''' <summary>
+    ''' Adds the number of consultations to the group text and shows the group if it has any.
+    ''' </summary>
+    Private Sub AddTypeGroup(ByVal group As TreeNode)
+        If group.Nodes.Count > 0 Then
+            group.Text = group.Text & " (" & group.Nodes.Count.ToString & ")"
+            Tab.addNode(group)
+        End If
     End Sub
 
     ''' <summary>
