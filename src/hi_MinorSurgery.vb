@@ -516,7 +516,7 @@ Public Class hi_MinorSurgery
                         For Each surg In procedureRows
 
                             ' Procedure rows are sorted newest first, so the first insertion code
-                            ' found sets bImplIns, even when that row is not on the trigger date.
+                            ' found on the trigger date sets bImplIns.
                             ' Any later insertion row then jumps to SkipImplants, which is past
                             ' the end of the loop. That ends the scan of this patient's procedure
                             ' rows for this trigger row, including any non-implant rows that would
@@ -524,7 +524,7 @@ Public Class hi_MinorSurgery
                             If bImplIns = True And (surg("readCode") = "61KA." Or surg("readCode") = "7G2AG") Then
                                 GoTo SkipImplants
                             End If
-                            If surg("readCode") = "61KA." Or surg("readCode") = "7G2AG" Then
+                            If (surg("readCode") = "61KA." Or surg("readCode") = "7G2AG") And CDate(surg("StartDate")).Date = ESDate Then
                                 bImplIns = True
                             End If
 
