@@ -677,15 +677,16 @@ Public Class hi_MinorSurgery_old
                         For Each dr As DataRow In ESProcedure
                             Dim duplicatecode As Boolean = False
                             ' When this row is "61KA." and a "7G2AG" row shares its date, the pair
-                            ' counts as one insertion. Exit For then stops the whole procedure
-                            ' loop, so no row after this one is examined for this visit. The order
-                            ' of same-date rows is not fixed by the "StartDate DESC" sort.
+                            ' counts as one insertion. Continue For then skips only this row, so
+                            ' the partner row records the insertion and later rows are still
+                            ' examined. The order of same-date rows is not fixed by the
+                            ' "StartDate DESC" sort.
                             For Each dr2 As DataRow In ESProcedure
                                 If CDate(dr("StartDate")).Date = CDate(dr2("StartDate")).Date Then
                                     If dr("readCode") = "61KA." And dr2("readCode") = "7G2AG" Then duplicatecode = True
                                 End If
                             Next
-                            If duplicatecode Then Exit For
+                            If duplicatecode Then Continue For
                             Dim thisDate As Date = CDate(dr("StartDate")).Date
                             If thisDate = StartDateOnly Then
                                 validES = True
