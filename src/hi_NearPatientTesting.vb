@@ -723,7 +723,7 @@ Public Class hi_NearPatientTesting
                 For Each row As DataRow In rows
                     service.ImportRow(row)
                 Next
-                Dim criteria() As DataRow = service.Select(ReadCodes.GetWhere("Completed"), "StartDate DESC")
+                Dim criteria() As DataRow = service.Select(ReadCodes.GetWhere("Completed"), "StartDate ASC")
                 If criteria.Length > 0 Then
                     For Each row As DataRow In criteria
                         Dim summer As Date = CDate(row("StartDate")).Date
