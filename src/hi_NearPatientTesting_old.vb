@@ -587,7 +587,7 @@ Public Class hi_NearPatientTesting_old
                 For Each PatientRow2 In orows
                     dummy.ImportRow(PatientRow2)
                 Next
-                rows = dummy.Select(ReadCodes.GetWhere("Completed"), "StartDate DESC")
+                rows = dummy.Select(ReadCodes.GetWhere("Completed"), "StartDate ASC")
                 If rows.Length > 0 Then
                     For Each firstRow In rows
                         Dim rowDate As Date = CType(firstRow("StartDate"), Date).Date
