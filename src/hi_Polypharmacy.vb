@@ -224,7 +224,7 @@ Public Class hi_Polypharmacy
             Next
 
             If getFlU Then
-                counts.Patients_Reviewed.Incriment()
+                If Not row.PassAssessment OrElse row.Assessment <> "Initial" Then counts.Patients_Reviewed.Incriment()
             Else
                 counts.No_Review.Incriment()
             End If
