@@ -253,7 +253,7 @@ Public Class hi_SexualHealth
         Dim Budget As Decimal = SVToolMain.ServiceControls.getBudget("SexualHealth")
 
         '  -- get the data for this LES
-        FillSHPatients(AuditTable, readcodes.GetTriggerWhere, MainDataSet, worker)
+        FillSHPatients(AuditTable, readcodes.GetTriggerWhere, MainDataSet, worker, TriggerErrors)
 
         If AuditTable.Rows.Count > 0 Then
             ' Computed only when there are rows, so there is no division by zero.
@@ -583,6 +583,7 @@ Public Class hi_SexualHealth
                             End If
                             ' -- set episode cycle open/close status
                             thisPatient.LastCycleOpen = (stoppedDate = Nothing)
+                            thisPatient.LastCycleStart = triggerFullDate
                             ' LastCycleOpen is overwritten by each audited episode, so the value
                             ' read after the loop is from the patient's last audited episode in
                             ' StartDate order.
@@ -722,13 +723,13 @@ Public Class hi_SexualHealth
                     '  -- create insert for stopped close read code where last stopped cycle is open at end
                     If PatientObject.LastCycleOpen = True Then
                         '  -- if emd of audit period can complete the last cycle add the next visit read code
-                        If PatientObject.StartDate.AddDays(90) >= SVToolMain.AuditEnd Then
+                        If PatientObject.LastCycleStart.AddDays(90) >= SVToolMain.AuditEnd Then
                             '  -- add code
                             Dim stoppedcode() As String = readcodes.GetReadCodes("Stopped", 1)
                             '  -- should be one read code
                             If stoppedcode.Length = 1 Then
                                 ' Reached only when the last audited episode had no stop code, the
-                                ' first included trigger plus 90 days is on or after AuditEnd, and
+                                ' last audited trigger plus 90 days is on or after AuditEnd, and
                                 ' exactly one flag-1 Stopped code exists. That code and the term
                                 ' ID set in the constructor are offered as a record insert.
                                 Dim rc As String = stoppedcode(0)
@@ -816,7 +817,7 @@ Public Class hi_SexualHealth
             For episodeCounter As Integer = 0 To episodes.GetUpperBound(0)
 
                 '  -- reset everything before proceeding
-                Dim TriggerDateDebug As Date = episodes(episodeCounter).Item("StartDate")
+                Dim TriggerDateDebug As Date = CDate(episodes(episodeCounter).Item("StartDate")).Date
                 ' Each episode is rebuilt from scratch, reading the patient's codes again from the
                 ' main ReadCodes table.
                 Dim RC1 As String = episodes(episodeCounter).Item("ReadCode")
@@ -839,10 +840,9 @@ Public Class hi_SexualHealth
                 Dim StoppedRows() As DataRow = relevantRows.Select(readcodes.GetWhere("Stopped"), "StartDate ASC")
                 If StoppedRows.Length > 0 Then
                     For thisStoppedDate As Integer = 0 To StoppedRows.Length - 1
-                        Dim thisDate As Date = StoppedRows(thisStoppedDate).Item("StartDate")
-                        ' This compares full timestamps, not just dates, and has no 90-day
-                        ' start-of-year exclusion. An episode kept here can differ from the one
-                        ' DoAudit kept.
+                        Dim thisDate As Date = CDate(StoppedRows(thisStoppedDate).Item("StartDate")).Date
+                        ' This compares dates only and has no 90-day start-of-year exclusion.
+                        ' An episode kept here can differ from the one DoAudit kept.
                         If thisDate > TriggerDateDebug Then
                             stoppedRC = StoppedRows(thisStoppedDate).Item("ReadCode")
                             Dim ReadCodeFlag As Integer = readcodes.GetFlag(StoppedRows(thisStoppedDate).Item("ReadCode"))
@@ -869,12 +869,11 @@ Public Class hi_SexualHealth
                         ThisPatientDebug = SexualHealthDebug.addPatient(PatientKey, TriggerDateDebug, RC1, stoppedDate, stoppedRC)
                     End If
 
-                    ' The debug window is three calendar months from the full trigger timestamp.
-                    ' The DoAudit window is 90 days from the trigger date, so the two ranges can
-                    ' end on different days.
-                    Dim auditEpisodeEnd As Date = TriggerDateDebug.AddMonths(3)
+                    ' The debug window is 90 days from the trigger date, the same as the
+                    ' DoAudit window.
+                    Dim auditEpisodeEnd As Date = TriggerDateDebug.AddDays(90)
                     If stoppedDate <> Nothing Then
-                        If stoppedDate < TriggerDateDebug.AddMonths(3) Then
+                        If stoppedDate < TriggerDateDebug.AddDays(90) Then
                             auditEpisodeEnd = stoppedDate
                         End If
                     End If
@@ -889,10 +888,13 @@ Public Class hi_SexualHealth
                     DebugDate(relevantRows, ThisPatientDebug, readcodes.GetWhere("Prescribing"), "Prescribing", TriggerDateDebug, auditEpisodeEnd)
 
                     '  -- HIV positive - screening test not needed
-                    DebugDate(relevantRows, ThisPatientDebug, readcodes.GetWhere("scrnHIV"), "HIV Screening", TriggerDateDebug, auditEpisodeEnd)
+                    If relevantRows.Select(readcodes.GetWhere("HIVpos")).Length > 0 Then
+                        DebugDate(relevantRows, ThisPatientDebug, readcodes.GetWhere("HIVpos"), "HIV positive, screening not required", Date.MinValue, Date.MaxValue)
+                    Else
+                        DebugDate(relevantRows, ThisPatientDebug, readcodes.GetWhere("scrnHIV"), "HIV Screening", TriggerDateDebug, auditEpisodeEnd)
+                    End If
 
-                    ' HIV positive status is not applied here. HIV screening is always listed as
-                    ' an ordinary criterion.
+                    ' An HIV positive code of any date replaces HIV screening, as in DoAudit.
                     DebugDate(relevantRows, ThisPatientDebug, readcodes.GetWhere("scrnSyph"), "Syphilis Screening", TriggerDateDebug, auditEpisodeEnd)
                     DebugDate(relevantRows, ThisPatientDebug, readcodes.GetWhere("scrnGon"), "Gonorrhoea Screening", TriggerDateDebug, auditEpisodeEnd)
                     DebugDate(relevantRows, ThisPatientDebug, readcodes.GetWhere("scrnChla"), "Chlamydia Screening", TriggerDateDebug, auditEpisodeEnd)
@@ -1030,8 +1032,8 @@ Public Class hi_SexualHealth
 
                 '  -- wrapped in try catch to handle duplicates which may happen
                 Try
-                    ' A row that breaks a table constraint is skipped. DoAudit passes no
-                    ' ErrorTree, so there such duplicates are dropped without any node.
+                    ' A row that breaks a table constraint is skipped. DoAudit passes
+                    ' TriggerErrors, so such duplicates are listed there.
                     DestinationTable.Rows.Add(NewRow)
 
                 Catch ex As Exception
@@ -1246,6 +1248,7 @@ Public Class hi_SexualHealth
         Private s_PatientRow As DataRow
         Private s_enabled As Boolean = True
         Public CycleOpenAtYearEnd As Boolean = False
+        Public LastCycleStart As Date
         Private s_patientNode As TreeNode
         Private s_pass As Boolean
         Private s_LastCycleOpen As Boolean = False
@@ -1375,8 +1378,7 @@ Public Class hi_SexualHealth
 
             s_encounter = PatientRow.Item("EncounterKey")
             ' The patient's StartDate is the trigger of the row that created the patient, which is
-            ' the first included episode. It is used for the export and for the 90-day AuditEnd
-            ' check.
+            ' the first included episode. It is used for the export.
             s_startDate = PatientRow.Item("StartDate")
             s_pass = False
             s_patientNode = New TreeNode
