@@ -49,8 +49,9 @@ Module hi_basket_audit
 
         ' Any connection or query failure is ignored here. The file is still written with whatever
         ' rows were loaded, possibly only the Root element.
+        Dim ThisConnection As OleDbConnection = Nothing
         Try
-            Dim ThisConnection As New OleDbConnection(ConnectionString)
+            ThisConnection = New OleDbConnection(ConnectionString)
             ThisConnection.Open()
 
             Dim isPatients As Boolean = False
@@ -119,6 +120,8 @@ Module hi_basket_audit
 
         Catch e As Exception
 
+        Finally
+            If ThisConnection IsNot Nothing Then ThisConnection.Close()
         End Try
 
         Dim DestinationFileName As String = ""
@@ -193,6 +196,8 @@ Module hi_basket_audit
                 fs.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
+            Finally
+                fs.Close()
             End Try
 
         End If
