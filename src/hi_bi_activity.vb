@@ -20,7 +20,7 @@ Module hi_bi_activity
 
         Dim description As String = ""
 
-        Dim dr As OleDbDataReader
+        Dim dr As OleDbDataReader = Nothing
         Dim thedate As Date
         Dim r As DataRow
 
@@ -137,6 +137,10 @@ Module hi_bi_activity
         Catch ex As Exception
             ' Rows added before the failure stay in fillTable.
             stat = False
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then
+                dr.Close()
+            End If
         End Try
         Return stat
     End Function
