@@ -351,11 +351,12 @@ Public Class hi_IUCD
                     Dim p As IUCDpatient
                     If patientExists(patientKey) Then
                         p = getPatient(patientKey)
-                        ' This is set only when an earlier row in this run already created the
-                        ' patient, so it marks the second and later fittings of the same patient.
-                        row.Item("FirstEntry") = True
+                        ' An earlier row in this run already created the patient, so this is the
+                        ' second or a later fitting of the same patient.
+                        row.Item("FirstEntry") = False
                     Else
                         p = newPatient(patientKey, surname, forename, CHINumber, dateOfBirth)
+                        row.Item("FirstEntry") = True
                     End If
 
                     Dim Claim As Boolean = False
