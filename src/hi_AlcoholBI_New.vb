@@ -371,25 +371,25 @@ Public Class hi_AlcoholBI_New
         'Loop readcodes by start date in ascending order (oldest first)
         For count = 0 To TriggerRows.Length - 1
 
-            Dim lodJabDate As Date = CDate(TriggerRows(count)("StartDate"))
+            Dim eventDateTime As Date = CDate(TriggerRows(count)("StartDate"))
             ' Only triggers dated strictly after the contract start literal are considered. A
             ' trigger on that day itself is ignored, and only these triggers update
             ' previousCycleStart.
-            If lodJabDate.Date > #4/1/2014# Then
+            If eventDateTime.Date > #4/1/2014# Then
 
                 Dim ClinicalPresentation As Date = CDate(TriggerRows(count)("StartDate"))
-                Dim lodTrip As Date = ClinicalPresentation.Date
+                Dim cycleStart As Date = ClinicalPresentation.Date
 
                 ' Several triggers on one day make a single cycle, because previousCycleStart
                 ' holds the last cycle day. Triggers before the audit StartDate open no cycle, but
                 ' they still update previousCycleStart below.
-                If lodTrip >= StartDate And lodTrip <> previousCycleStart Then
+                If cycleStart >= StartDate And cycleStart <> previousCycleStart Then
                     'Set the end of the cycle to the day before the next presentation or to the audit end
-                    Dim lodNexTrip As Date = AuditEnd
+                    Dim cycleEnd As Date = AuditEnd
 
                     If count = TriggerRows.Length - 1 Then
                         'If the readcode is the last set the end date to the end of the audit
-                        lodNexTrip = AuditEnd
+                        cycleEnd = AuditEnd
                     Else
                         ' The search starts at count itself, and same-day triggers fail the >
                         ' test. The cycle therefore ends the day before the next distinct
@@ -397,38 +397,38 @@ Public Class hi_AlcoholBI_New
                         ' days 10 to 19. If every remaining trigger is on the same day, the end
                         ' stays AuditEnd.
                         For loopCount2 = count To TriggerRows.Length - 1
-                            lodJabDate = CDate(TriggerRows(loopCount2)("StartDate"))
-                            Dim NextClinicalPresentation As Date = lodJabDate.Date
-                            If NextClinicalPresentation > lodTrip Then
+                            eventDateTime = CDate(TriggerRows(loopCount2)("StartDate"))
+                            Dim NextClinicalPresentation As Date = eventDateTime.Date
+                            If NextClinicalPresentation > cycleStart Then
                                 'Set new start date
-                                lodJabDate = NextClinicalPresentation.AddDays(-1)
-                                lodNexTrip = lodJabDate.Date
+                                eventDateTime = NextClinicalPresentation.AddDays(-1)
+                                cycleEnd = eventDateTime.Date
                                 Exit For
                             End If
                         Next
                     End If
 
                     'Create sub node for cycle
-                    Dim TripNode As TreeNode = addNode(Patient, TreeIcon.BOOK, lodTrip.ToString("dd/MM/yyyy") & " - Clinical presentation or suspicion", "", "", Color.Black, Nothing)
+                    Dim cycleNode As TreeNode = addNode(Patient, TreeIcon.BOOK, cycleStart.ToString("dd/MM/yyyy") & " - Clinical presentation or suspicion", "", "", Color.Black, Nothing)
                     ' Each cycle node gets its own copy of the patient info.
-                    TripNode.Tag = pInfo.Clone
+                    cycleNode.Tag = pInfo.Clone
 
                     'Create New Cycle object for current cycle and add to collection
-                    Dim cyclePresentation As New PresentationCycle(lodTrip, lodNexTrip)
+                    Dim cyclePresentation As New PresentationCycle(cycleStart, cycleEnd)
                     patientCycles.Add(cyclePresentation)
 
-                    addNode(TripNode, TreeIcon.BOOK, "Alcohol Screening", "", "", Color.Blue, Nothing)
+                    addNode(cycleNode, TreeIcon.BOOK, "Alcohol Screening", "", "", Color.Blue, Nothing)
 
                     ' Any decline code on or after the presentation date counts, with no check
                     ' against the cycle end. A decline takes precedence over other-agency
                     ' screening and FAST for this cycle.
                     For loopCount = 0 To ScreenDeclined.Length - 1
                         Dim declined As DataRow = ScreenDeclined(loopCount)
-                        lodJabDate = CDate(declined("StartDate"))
-                        Dim nowDeclined As Date = lodJabDate.Date
-                        If nowDeclined >= lodTrip Then
+                        eventDateTime = CDate(declined("StartDate"))
+                        Dim nowDeclined As Date = eventDateTime.Date
+                        If nowDeclined >= cycleStart Then
                             'Code indicates screening is not required or the patient declined
-                            addNode(TripNode, TreeIcon.BOOK, nowDeclined.ToString("dd/MM/yyyy") & " - Alcohol screening declined", "Readcode: " & declined("Readcode"), "Alcohol Screening", Color.DarkGray, Nothing)
+                            addNode(cycleNode, TreeIcon.BOOK, nowDeclined.ToString("dd/MM/yyyy") & " - Alcohol screening declined", "Readcode: " & declined("Readcode"), "Alcohol Screening", Color.DarkGray, Nothing)
                             cyclePresentation.ScreeningDeclined = True
                             Exit For
                         End If
@@ -440,13 +440,13 @@ Public Class hi_AlcoholBI_New
                         ' that date.
                         For loopCount = 0 To ScreenBiOther.Length - 1
                             Dim decliner As DataRow = ScreenBiOther(loopCount)
-                            lodJabDate = CDate(decliner("StartDate"))
-                            Dim nowDeclined As Date = lodJabDate.Date
-                            If nowDeclined >= lodTrip Then
+                            eventDateTime = CDate(decliner("StartDate"))
+                            Dim nowDeclined As Date = eventDateTime.Date
+                            If nowDeclined >= cycleStart Then
                                 'Code indicates the patient was screened positive by another agency
                                 cyclePresentation.FASTdate = nowDeclined
-                                addNode(TripNode, TreeIcon.BOOK, nowDeclined.ToString("dd/MM/yyyy") & " - Positive screening by other agency", "Readcode: " & decliner("Readcode"), "Alcohol Screening", Color.DarkGray, Nothing)
-                                addNode(TripNode, TreeIcon.BOOK, "Brief Intervention Indicated", "", "", Color.Blue, Nothing)
+                                addNode(cycleNode, TreeIcon.BOOK, nowDeclined.ToString("dd/MM/yyyy") & " - Positive screening by other agency", "Readcode: " & decliner("Readcode"), "Alcohol Screening", Color.DarkGray, Nothing)
+                                addNode(cycleNode, TreeIcon.BOOK, "Brief Intervention Indicated", "", "", Color.Blue, Nothing)
                                 cyclePresentation.ScreeningByOther = True
                                 Exit For
                             End If
@@ -460,25 +460,25 @@ Public Class hi_AlcoholBI_New
                         ' the cycle end.
                         For loopCount = 0 To FASTscreen.Length - 1
                             Dim fast As DataRow = FASTscreen(loopCount)
-                            lodJabDate = CDate(fast("StartDate"))
-                            Dim nowFast As Date = lodJabDate.Date
-                            If nowFast >= lodTrip And nowFast <= lodNexTrip Then
+                            eventDateTime = CDate(fast("StartDate"))
+                            Dim nowFast As Date = eventDateTime.Date
+                            If nowFast >= cycleStart And nowFast <= cycleEnd Then
                                 Dim val As String = fast("Value")
                                 ' Banded results map to one representative score so that the > 2
                                 ' threshold in FASTpositive and BIIndicated holds. The band 0 - 2
                                 ' becomes 0, 3 - 7 becomes 3, and > 7 becomes 8.
                                 If val.Contains("Score: 0 - 2") Then
                                     cyclePresentation.FASTscore = 0
-                                    addNode(TripNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: 0 - 2", "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
-                                    addNode(TripNode, TreeIcon.BOOK, "Brief Intervention not indicated - FAST score negative", "", "", Color.Blue, Nothing)
+                                    addNode(cycleNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: 0 - 2", "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
+                                    addNode(cycleNode, TreeIcon.BOOK, "Brief Intervention not indicated - FAST score negative", "", "", Color.Blue, Nothing)
                                 ElseIf val.Contains("Score: 3 - 7") Then
                                     cyclePresentation.FASTscore = 3
-                                    addNode(TripNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: 3 - 7", "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
-                                    addNode(TripNode, TreeIcon.BOOK, "Brief Intervention Indicated", "", "", Color.Blue, Nothing)
+                                    addNode(cycleNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: 3 - 7", "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
+                                    addNode(cycleNode, TreeIcon.BOOK, "Brief Intervention Indicated", "", "", Color.Blue, Nothing)
                                 ElseIf val.Contains("Score: > 7") Then
                                     cyclePresentation.FASTscore = 8
-                                    addNode(TripNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: > 7", "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
-                                    addNode(TripNode, TreeIcon.BOOK, "Brief Intervention Indicated", "", "", Color.Blue, Nothing)
+                                    addNode(cycleNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: > 7", "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
+                                    addNode(cycleNode, TreeIcon.BOOK, "Brief Intervention Indicated", "", "", Color.Blue, Nothing)
                                 Else
                                     ' Any other text is parsed as a number, and a negative result
                                     ' is shown as an unknown score. A result of -1 leaves
@@ -487,17 +487,17 @@ Public Class hi_AlcoholBI_New
                                     cyclePresentation.FASTscore = GetIntegerValue(val)
 
                                     If cyclePresentation.FASTscore >= 0 Then
-                                        addNode(TripNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: " & cyclePresentation.FASTscore, "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
+                                        addNode(cycleNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: " & cyclePresentation.FASTscore, "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
                                         If cyclePresentation.BIIndicated Then
-                                            addNode(TripNode, TreeIcon.BOOK, "Brief Intervention Indicated", "", "", Color.Blue, Nothing)
+                                            addNode(cycleNode, TreeIcon.BOOK, "Brief Intervention Indicated", "", "", Color.Blue, Nothing)
                                         Else
-                                            addNode(TripNode, TreeIcon.BOOK, "Brief Intervention not indicated - FAST score negative", "", "", Color.Blue, Nothing)
+                                            addNode(cycleNode, TreeIcon.BOOK, "Brief Intervention not indicated - FAST score negative", "", "", Color.Blue, Nothing)
                                         End If
                                     Else
-                                        addNode(TripNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: unknown", "The FAST score is required to determine if a patient" & vbNewLine & _
+                                        addNode(cycleNode, TreeIcon.TICK, nowFast.ToString("dd/MM/yyyy") & " - FAST Questionnaire Score: unknown", "The FAST score is required to determine if a patient" & vbNewLine & _
                                                 "should be offered a Brief intervention." & vbNewLine & vbNewLine & _
                                                 "Read code: " & fast("ReadCode"), "FAST Questionnaire", Color.DarkGreen, Nothing)
-                                        addNode(TripNode, TreeIcon.BOOK, "Brief Intervention may be indicated - FAST Score unknown?", "", "", Color.Red, Nothing)
+                                        addNode(cycleNode, TreeIcon.BOOK, "Brief Intervention may be indicated - FAST Score unknown?", "", "", Color.Red, Nothing)
                                     End If
                                 End If
                                 ' Completion is set whatever the score, so ScreeningComplete is
@@ -511,7 +511,7 @@ Public Class hi_AlcoholBI_New
 
                         'Fast score not found then add an error
                         If Not cyclePresentation.FASTCompleted Then
-                            addNode(TripNode, TreeIcon.ERROR_ICON, "FAST questionnaire/declined/not required: Not recorded", "FAST questionnaire/declined/not required should be recorded at time of presentation.", "FAST Questionnaire", Color.Red, Nothing)
+                            addNode(cycleNode, TreeIcon.ERROR_ICON, "FAST questionnaire/declined/not required: Not recorded", "FAST questionnaire/declined/not required should be recorded at time of presentation.", "FAST Questionnaire", Color.Red, Nothing)
                             cyclePresentation.NoScreening = True
                         End If
 
@@ -524,9 +524,9 @@ Public Class hi_AlcoholBI_New
                         Dim biRCode As String = ""
                         For loopCount = 0 To DataBI.Length - 1
                             Dim biRow As DataRow = DataBI(loopCount)
-                            lodJabDate = CDate(biRow("StartDate"))
-                            Dim nowbi As Date = lodJabDate.Date
-                            If nowbi >= cyclePresentation.FASTdate And nowbi <= lodNexTrip Then
+                            eventDateTime = CDate(biRow("StartDate"))
+                            Dim nowbi As Date = eventDateTime.Date
+                            If nowbi >= cyclePresentation.FASTdate And nowbi <= cycleEnd Then
                                 Dim nowFlag As Integer = readcodes.GetFlag(biRow("ReadCode"))
                                 ' latestBIDate = Nothing compares against Date.MinValue, which
                                 ' marks nothing found yet. On the latest day the highest flag
@@ -557,18 +557,18 @@ Public Class hi_AlcoholBI_New
                         If latestBIDate = Nothing Then
                             ' Reached when no provided, other-agency or declined BI code falls
                             ' inside the window.
-                            addNode(TripNode, TreeIcon.ERROR_ICON, "Brief intervention - not recorded", "Patients with a FAST Score of 3 or above should be provided a brief intervention", "Brief Intervention", Color.Red, Nothing)
+                            addNode(cycleNode, TreeIcon.ERROR_ICON, "Brief intervention - not recorded", "Patients with a FAST Score of 3 or above should be provided a brief intervention", "Brief Intervention", Color.Red, Nothing)
                         Else
                             Select Case biFlag
                                 Case 1
-                                    addNode(TripNode, TreeIcon.TICK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention provided", "Read code: " & biRCode, "Brief Intervention", Color.DarkGreen, Nothing)
+                                    addNode(cycleNode, TreeIcon.TICK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention provided", "Read code: " & biRCode, "Brief Intervention", Color.DarkGreen, Nothing)
                                     cyclePresentation.BIRecorded = True
                                     cyclePresentation.BIdate = latestBIDate
                                 Case 2
-                                    addNode(TripNode, TreeIcon.BOOK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention provided by other agency", "Read code: " & biRCode, "Brief Intervention", Color.DarkGray, Nothing)
+                                    addNode(cycleNode, TreeIcon.BOOK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention provided by other agency", "Read code: " & biRCode, "Brief Intervention", Color.DarkGray, Nothing)
                                     cyclePresentation.BIByOther = True
                                 Case 3
-                                    addNode(TripNode, TreeIcon.BOOK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention declined / not required", "Read code: " & biRCode, "Brief Intervention", Color.DarkGray, Nothing)
+                                    addNode(cycleNode, TreeIcon.BOOK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention declined / not required", "Read code: " & biRCode, "Brief Intervention", Color.DarkGray, Nothing)
                                     cyclePresentation.BIDeclined = True
                             End Select
                         End If
@@ -579,13 +579,13 @@ Public Class hi_AlcoholBI_New
                         Dim biRCode As String = ""
                         For loopCount = 0 To DataBI.Length - 1
                             Dim biRow As DataRow = DataBI(loopCount)
-                            lodJabDate = CDate(biRow("StartDate"))
-                            Dim nowbi As Date = lodJabDate.Date
+                            eventDateTime = CDate(biRow("StartDate"))
+                            Dim nowbi As Date = eventDateTime.Date
                             ' This branch runs when no BI is indicated or screening is incomplete,
                             ' unless screening was declined. The window opens at the presentation
                             ' date. A provided BI found here is shown as an error because it
                             ' cannot be claimed, but it still sets BIRecorded.
-                            If nowbi >= lodTrip And nowbi <= lodNexTrip Then
+                            If nowbi >= cycleStart And nowbi <= cycleEnd Then
                                 Dim nowFlag As Integer = readcodes.GetFlag(biRow("ReadCode"))
                                 If latestBIDate = Nothing Then
                                     'First item found
@@ -610,70 +610,70 @@ Public Class hi_AlcoholBI_New
                         If latestBIDate <> Nothing Then
                             Select Case biFlag
                                 Case 1
-                                    addNode(TripNode, TreeIcon.ERROR_ICON, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention provided", "Screening must be completed with the FAST score recorded before a brief intervention claim can be made" & vbNewLine & "Read code: " & biRCode, "Brief Intervention", Color.Red, Nothing)
+                                    addNode(cycleNode, TreeIcon.ERROR_ICON, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention provided", "Screening must be completed with the FAST score recorded before a brief intervention claim can be made" & vbNewLine & "Read code: " & biRCode, "Brief Intervention", Color.Red, Nothing)
                                     cyclePresentation.BIRecorded = True
                                     cyclePresentation.BIdate = latestBIDate
                                 Case 2
-                                    addNode(TripNode, TreeIcon.BOOK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention provided by other agency", "Read code: " & biRCode, "Brief Intervention", Color.DarkGray, Nothing)
+                                    addNode(cycleNode, TreeIcon.BOOK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention provided by other agency", "Read code: " & biRCode, "Brief Intervention", Color.DarkGray, Nothing)
                                     cyclePresentation.BIByOther = True
                                 Case 3
-                                    addNode(TripNode, TreeIcon.BOOK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention declined / not required", "Read code: " & biRCode, "Brief Intervention", Color.DarkGray, Nothing)
+                                    addNode(cycleNode, TreeIcon.BOOK, latestBIDate.ToString("dd/MM/yyyy") & " - Brief intervention declined / not required", "Read code: " & biRCode, "Brief Intervention", Color.DarkGray, Nothing)
                                     cyclePresentation.BIDeclined = True
                             End Select
                         End If
 
                     End If
 
-                    Dim TripScreen As Integer = 0
-                    Dim TripBrInt As Integer = 0
+                    Dim cycleScreeningStatus As Integer = 0
+                    Dim cycleBIStatus As Integer = 0
                     'Set status icon for period and screening/bi elements
                     If cyclePresentation.ScreeningComplete Or cyclePresentation.ScreeningByOther Or cyclePresentation.ScreeningDeclined Then
-                        TripScreen = 2
+                        cycleScreeningStatus = 2
                     ElseIf cyclePresentation.ScreeningIncomplete Then
-                        TripScreen = 1
+                        cycleScreeningStatus = 1
                     End If
                     If cyclePresentation.BIComplete Then
-                        TripBrInt = 2
+                        cycleBIStatus = 2
                     ElseIf cyclePresentation.BIIncomplete Then
-                        TripBrInt = 1
+                        cycleBIStatus = 1
                     End If
 
-                    ' Same icon table as the patient node: index 25 + 3 × TripScreen + TripBrInt.
+                    ' Same icon table as the patient node: index 25 + 3 × cycleScreeningStatus + cycleBIStatus.
                     ' The 0 and 0 case uses 0, with 25 when selected.
-                    If TripScreen = 0 And TripBrInt = 0 Then
-                        TripNode.ImageIndex = 0
-                        TripNode.SelectedImageIndex = 25
-                    ElseIf TripScreen = 0 And TripBrInt = 1 Then
-                        TripNode.ImageIndex = 26
-                        TripNode.SelectedImageIndex = 26
-                    ElseIf TripScreen = 0 And TripBrInt = 2 Then
-                        TripNode.ImageIndex = 27
-                        TripNode.SelectedImageIndex = 27
-                    ElseIf TripScreen = 1 And TripBrInt = 0 Then
-                        TripNode.ImageIndex = 28
-                        TripNode.SelectedImageIndex = 28
-                    ElseIf TripScreen = 1 And TripBrInt = 1 Then
-                        TripNode.ImageIndex = 29
-                        TripNode.SelectedImageIndex = 29
-                    ElseIf TripScreen = 1 And TripBrInt = 2 Then
-                        TripNode.ImageIndex = 30
-                        TripNode.SelectedImageIndex = 30
-                    ElseIf TripScreen = 2 And TripBrInt = 0 Then
-                        TripNode.ImageIndex = 31
-                        TripNode.SelectedImageIndex = 31
-                    ElseIf TripScreen = 2 And TripBrInt = 1 Then
-                        TripNode.ImageIndex = 32
-                        TripNode.SelectedImageIndex = 32
-                    ElseIf TripScreen = 2 And TripBrInt = 2 Then
-                        TripNode.ImageIndex = 33
-                        TripNode.SelectedImageIndex = 33
+                    If cycleScreeningStatus = 0 And cycleBIStatus = 0 Then
+                        cycleNode.ImageIndex = 0
+                        cycleNode.SelectedImageIndex = 25
+                    ElseIf cycleScreeningStatus = 0 And cycleBIStatus = 1 Then
+                        cycleNode.ImageIndex = 26
+                        cycleNode.SelectedImageIndex = 26
+                    ElseIf cycleScreeningStatus = 0 And cycleBIStatus = 2 Then
+                        cycleNode.ImageIndex = 27
+                        cycleNode.SelectedImageIndex = 27
+                    ElseIf cycleScreeningStatus = 1 And cycleBIStatus = 0 Then
+                        cycleNode.ImageIndex = 28
+                        cycleNode.SelectedImageIndex = 28
+                    ElseIf cycleScreeningStatus = 1 And cycleBIStatus = 1 Then
+                        cycleNode.ImageIndex = 29
+                        cycleNode.SelectedImageIndex = 29
+                    ElseIf cycleScreeningStatus = 1 And cycleBIStatus = 2 Then
+                        cycleNode.ImageIndex = 30
+                        cycleNode.SelectedImageIndex = 30
+                    ElseIf cycleScreeningStatus = 2 And cycleBIStatus = 0 Then
+                        cycleNode.ImageIndex = 31
+                        cycleNode.SelectedImageIndex = 31
+                    ElseIf cycleScreeningStatus = 2 And cycleBIStatus = 1 Then
+                        cycleNode.ImageIndex = 32
+                        cycleNode.SelectedImageIndex = 32
+                    ElseIf cycleScreeningStatus = 2 And cycleBIStatus = 2 Then
+                        cycleNode.ImageIndex = 33
+                        cycleNode.SelectedImageIndex = 33
                     End If
 
                 End If
 
 
                 'Set Previous Period data
-                previousCycleStart = lodTrip
+                previousCycleStart = cycleStart
 
             End If
 
@@ -1218,31 +1218,31 @@ Public Class hi_AlcoholBI_New
                 'Loop readcodes by start date in ascending order (oldest first)
                 For count = 0 To TriggerRows.Length - 1
 
-                    Dim lodJabDate As Date = CDate(TriggerRows(count)("StartDate"))
-                    Dim lodTrip As Date = lodJabDate.Date
+                    Dim eventDateTime As Date = CDate(TriggerRows(count)("StartDate"))
+                    Dim cycleStart As Date = eventDateTime.Date
 
-                    If lodTrip >= [cDate] And lodTrip <> previousCycleStart Then
+                    If cycleStart >= [cDate] And cycleStart <> previousCycleStart Then
                         'Set the end of the cycle to the day before the next presentation or to the audit end
-                        Dim lodNexTrip As Date = AuditEnd
+                        Dim cycleEnd As Date = AuditEnd
 
                         If count = TriggerRows.Length - 1 Then
                             'If the readcode is the last set the end date to the end of the audit
-                            lodNexTrip = AuditEnd
+                            cycleEnd = AuditEnd
                         Else
                             For loopCount2 = count To TriggerRows.Length - 1
-                                lodJabDate = CDate(TriggerRows(loopCount2)("StartDate"))
-                                Dim lodTip2 As Date = lodJabDate.Date
-                                If lodTip2 > lodTrip Then
+                                eventDateTime = CDate(TriggerRows(loopCount2)("StartDate"))
+                                Dim nextPresentation As Date = eventDateTime.Date
+                                If nextPresentation > cycleStart Then
                                     'Set new start date
-                                    lodJabDate = lodTip2.AddDays(-1)
-                                    lodNexTrip = lodJabDate.Date
+                                    eventDateTime = nextPresentation.AddDays(-1)
+                                    cycleEnd = eventDateTime.Date
                                     Exit For
                                 End If
                             Next
                         End If
 
                         Dim secondCycleStart As Date = Nothing
-                        Dim cyclePresentation As New PresentationCycle(lodTrip, lodNexTrip)
+                        Dim cyclePresentation As New PresentationCycle(cycleStart, cycleEnd)
 
                         'Set criteria for screening declined read codes
                         crit = pInfo.newCriteria("Presentation " & (count + 1).ToString & " - Screening: Alcohol screening declined", readcodes.GetWhere("Screen Declined"))
@@ -1251,10 +1251,10 @@ Public Class hi_AlcoholBI_New
                         ' after the presentation date marks the cycle declined.
                         For loopCount = 0 To ScreenDeclined.Length - 1
                             Dim declined As DataRow = ScreenDeclined(loopCount)
-                            lodJabDate = CDate(declined("StartDate"))
-                            Dim nowDeclined As Date = lodJabDate.Date
+                            eventDateTime = CDate(declined("StartDate"))
+                            Dim nowDeclined As Date = eventDateTime.Date
                             Dim ExclusionReason As String = ""
-                            If nowDeclined >= lodTrip Then
+                            If nowDeclined >= cycleStart Then
                                 'Code indicates screening is not required or the patient declined
                                 ExclusionReason = "Match, skip rest of audit"
                                 cyclePresentation.ScreeningDeclined = True
@@ -1272,10 +1272,10 @@ Public Class hi_AlcoholBI_New
 
                             For loopCount = 0 To ScreenBiOther.Length - 1
                                 Dim decliner As DataRow = ScreenBiOther(loopCount)
-                                lodJabDate = CDate(decliner("StartDate"))
-                                Dim nowDeclined As Date = lodJabDate.Date
+                                eventDateTime = CDate(decliner("StartDate"))
+                                Dim nowDeclined As Date = eventDateTime.Date
                                 Dim ExclusionReason As String = ""
-                                If nowDeclined >= lodTrip Then
+                                If nowDeclined >= cycleStart Then
                                     'Code indicates the patient was screened positive by another agency
                                     ExclusionReason = "Match"
                                     cyclePresentation.ScreeningByOther = True
@@ -1296,13 +1296,13 @@ Public Class hi_AlcoholBI_New
 
                             For loopCount = 0 To FASTscreen.Length - 1
                                 Dim fast As DataRow = FASTscreen(loopCount)
-                                lodJabDate = CDate(fast("StartDate"))
-                                Dim nowFast As Date = lodJabDate.Date
+                                eventDateTime = CDate(fast("StartDate"))
+                                Dim nowFast As Date = eventDateTime.Date
                                 Dim ExclusionReason As String = ""
                                 ' In-window means on or after the presentation and not after the
                                 ' cycle end. Every row is logged, so the last in-window FAST sets
                                 ' the score shown.
-                                If nowFast >= lodTrip And nowFast <= lodNexTrip Then
+                                If nowFast >= cycleStart And nowFast <= cycleEnd Then
                                     Dim val As String = fast("Value")
                                     If val.Contains("Score: 0 - 2") Then
                                         cyclePresentation.FASTscore = 0
@@ -1329,7 +1329,7 @@ Public Class hi_AlcoholBI_New
                                     crit.passed = True
                                     cyclePresentation.FASTCompleted = True
                                 Else
-                                    If nowFast < lodTrip Then
+                                    If nowFast < cycleStart Then
                                         ExclusionReason = "Omitted: recorded before date of enhanced service"
                                     ElseIf secondCycleStart = Nothing Then
                                         ExclusionReason = "Omitted: recorded after next presentation"
@@ -1350,15 +1350,15 @@ Public Class hi_AlcoholBI_New
                             For loopCount = 0 To DataBI.Length - 1
                                 Dim bi As DataRow = DataBI(loopCount)
                                 Dim rCode As String = bi("ReadCode")
-                                lodJabDate = CDate(bi("StartDate"))
-                                Dim nowbi As Date = lodJabDate.Date
+                                eventDateTime = CDate(bi("StartDate"))
+                                Dim nowbi As Date = eventDateTime.Date
                                 Dim Flag As Integer = readcodes.GetFlag(rCode)
                                 Dim ExclusionReason As String = ""
 
                                 ' biStart = Nothing means no BI has matched yet in this cycle.
                                 If biStart = Nothing Then
                                     'First item found
-                                    If nowbi >= cyclePresentation.FASTdate And nowbi <= lodNexTrip Then
+                                    If nowbi >= cyclePresentation.FASTdate And nowbi <= cycleEnd Then
                                         ExclusionReason = "Match: " & readcodes.GetDescription(rCode)
                                         biStart = nowbi
                                         bestFlag = Flag
@@ -1368,14 +1368,14 @@ Public Class hi_AlcoholBI_New
                                         'Add readcode which is being excluded and the reason for exclusion to the debug nodes
                                         If nowbi < cyclePresentation.FASTdate Then
                                             ExclusionReason = "Omitted: Before screening date"
-                                        ElseIf nowbi > lodNexTrip Then
+                                        ElseIf nowbi > cycleEnd Then
                                             If secondCycleStart = Nothing Then
                                                 ExclusionReason = "Omitted: After next presentation"
                                             End If
                                         End If
                                     End If
                                 Else
-                                    If nowbi >= cyclePresentation.FASTdate And nowbi <= lodNexTrip Then
+                                    If nowbi >= cyclePresentation.FASTdate And nowbi <= cycleEnd Then
                                         If Flag > bestFlag Then
                                             ExclusionReason = "Match: " & readcodes.GetDescription(rCode) & " - replaces previous result"
                                             bestFlag = Flag
@@ -1387,7 +1387,7 @@ Public Class hi_AlcoholBI_New
                                     Else
                                         If nowbi < cyclePresentation.FASTdate Then
                                             ExclusionReason = "Before Screening date"
-                                        ElseIf nowbi > lodNexTrip Then
+                                        ElseIf nowbi > cycleEnd Then
                                             If secondCycleStart = Nothing Then
                                                 ExclusionReason = "Omitted: After next presentation"
                                             End If
@@ -1403,7 +1403,7 @@ Public Class hi_AlcoholBI_New
                     End If
 
                     'Set Previous Period data
-                    previousCycleStart = lodTrip
+                    previousCycleStart = cycleStart
 
                 Next 'End For (loop trigger readcodes)
 
