@@ -272,7 +272,7 @@ Public Class hi_AntiCoagulation_old
         Dim CareLabel As String
         Dim EligiblePatient As Boolean
         Dim FinishDate As Date
-        Dim AuditBirthday As Date
+        Dim warfarinStartDate As Date
         Dim DomVisDate As Date
 
         'If nothing was found - then just skip all this!
@@ -291,7 +291,7 @@ Public Class hi_AntiCoagulation_old
                     ' *** otherwise just leave it be                                                                                                          ***
                     ' ******************************************************************************************************************************************
                     Criteria = 0                    'reset points counter
-                    AuditBirthday = Nothing
+                    warfarinStartDate = Nothing
                     ' A null surname, forename or birth date fails the conversion here. The catch
                     ' block then lists the patient under Unhandled Errors.
                     Dim surname As String = StrConv(PatientRow("Surname"), VbStrConv.ProperCase)
@@ -454,9 +454,9 @@ Public Class hi_AntiCoagulation_old
                                 Dim LMSDateOnly As Date = LMSdate.Date
                                 'Ignore any Warfarin treatment start times after the report end
                                 If LMSDateOnly <= SVToolMain.AuditEnd Then
-                                    ' AuditBirthday becomes the lower date bound for criteria 3, 4
+                                    ' warfarinStartDate becomes the lower date bound for criteria 3, 4
                                     ' and 6 and the reference point for the stop node below.
-                                    AuditBirthday = LMSDateOnly
+                                    warfarinStartDate = LMSDateOnly
                                     'add this node to the audit report display
                                     SVToolMain.addNode(PatientNode, 12, LMSDateOnly.ToString("dd/MM/yyyy") & " - Warfarin Treatment Started", "Read code: " & row.Item("ReadCode"), "Warfarin treatment started", Color.DarkGreen, Nothing)
                                     PatientRow("WarfarinStarted") = "Pass"
@@ -486,7 +486,7 @@ Public Class hi_AntiCoagulation_old
                             For Each row As DataRow In ServiceRows
                                 Dim LMSdate As Date = row.Item("StartDate")
                                 Dim LMSDateOnly As Date = LMSdate.Date
-                                If LMSDateOnly > AuditBirthday Then
+                                If LMSDateOnly > warfarinStartDate Then
                                     Dim LMSNode As New TreeNode(LMSDateOnly.ToString("dd/MM/yyyy") & " - Warfarin treatment stopped")
                                     LMSNode.BackColor = Color.Lavender
                                     PatientNode.Nodes.Add(LMSNode)
@@ -522,7 +522,7 @@ Public Class hi_AntiCoagulation_old
 
                         'Update criteria code to use new and extended DoDateAudit function
                         'Criteria 3 - Target INR since treatment started.
-                        Dim Result_3 As result = DoDateAudit(True, codes, PatientNode, ReadCodes.GetWhere("TargetINR"), "Target INR", "Must be recorded at least once since treatment started", False, AuditBirthday, SVToolMain.AuditEnd)
+                        Dim Result_3 As result = DoDateAudit(True, codes, PatientNode, ReadCodes.GetWhere("TargetINR"), "Target INR", "Must be recorded at least once since treatment started", False, warfarinStartDate, SVToolMain.AuditEnd)
                         ' Target INR, Duration and the therapy record (criteria 3, 4 and 6) must
                         ' each fall between the conversion date and AuditEnd.
                         If Result_3.pass Then
@@ -538,7 +538,7 @@ Public Class hi_AntiCoagulation_old
 
                         'Criteria 4 - Must have a Duration guidance record
                         'Must be at least 1
-                        Dim Result_4 As result = DoDateAudit(True, codes, PatientNode, ReadCodes.GetWhere("Duration"), "Duration", "Must be recorded at least once since treatment started", False, AuditBirthday, SVToolMain.AuditEnd)
+                        Dim Result_4 As result = DoDateAudit(True, codes, PatientNode, ReadCodes.GetWhere("Duration"), "Duration", "Must be recorded at least once since treatment started", False, warfarinStartDate, SVToolMain.AuditEnd)
                         If Result_4.pass Then
                             Criteria += 1
                             PatientRow("Duration") = "Pass"
@@ -569,7 +569,7 @@ Public Class hi_AntiCoagulation_old
                         End If
 
                         'Criteria 6 - Must have a given warfarin date
-                        Dim Result_6 As result = DoDateAudit(True, codes, PatientNode, ReadCodes.GetWhere("TherapyRec"), "Given Anti-coagulation therapy record", "Must be recorded at least once since treatment started", False, AuditBirthday, SVToolMain.AuditEnd)
+                        Dim Result_6 As result = DoDateAudit(True, codes, PatientNode, ReadCodes.GetWhere("TherapyRec"), "Given Anti-coagulation therapy record", "Must be recorded at least once since treatment started", False, warfarinStartDate, SVToolMain.AuditEnd)
                         If Result_6.pass Then
                             Criteria += 1
                             PatientRow("TherapyRec") = "Pass"
