@@ -237,7 +237,7 @@ Public Class hi_AntiCoagulation
         Dim EndDate As Date
         Dim earlyReadCode As String
         Dim auditCriteria As Boolean
-        Dim pretendEndDate As Date
+        Dim serviceEndDate As Date
         Dim PeriodStart As Date
         Dim LabelDate As Date
         Dim EarlyLabelData As Date
@@ -252,10 +252,10 @@ Public Class hi_AntiCoagulation
         Dim VisitDate As Date
         Dim DomVisits As Integer
         Dim TreeDom As TreeNode
-        Dim errorTitle As String
-        Dim errorMessage As String
+        Dim errorSurname As String
+        Dim errorForename As String
         Dim testDate As Date
-        Dim errorDate As String
+        Dim errorDob As String
         Dim errorCHI As String
 
         If AuditTable.Rows.Count > 0 Then
@@ -312,7 +312,7 @@ Public Class hi_AntiCoagulation
                     ' later, so the patient is off the register. With a row start of 05/05/2022,
                     ' that same stop is not later, so the scan ends and the patient stays on.
                     readcodedata = temptable.Select(ReadCodes.GetWhere("service"), "StartDate DESC, ReadCode")      '1 = start, 2 = stop
-                    Dim pretendStartDate As Date = Nothing
+                    Dim warfarinStartDate As Date = Nothing
                     EarlyLabelData = Nothing
                     earlyReadCode = ""
                     OnRegister = True
@@ -343,7 +343,7 @@ Public Class hi_AntiCoagulation
 
                     'if unable to find out whether onregister yet more recent date/readcode combination found , doublecheck onregister value
                     If OnRegister Then
-                        pretendEndDate = SVToolMain.AuditEnd
+                        serviceEndDate = SVToolMain.AuditEnd
                         counts.Incriment("onRegister")
                     Else
                         'has come off register...but within last year?
@@ -355,7 +355,7 @@ Public Class hi_AntiCoagulation
                             'was on register this year
                             SVToolMain.addNode(NodeName, SVToolMain.TreeIcon.first, EarlyLabelData.ToString("dd/MM/yyyy") & " Enhanced service complete", "Read code: " & earlyReadCode, "Enhanced Service Complete", Drawing.Color.DarkGreen, Nothing)
                         End If
-                        pretendEndDate = EarlyLabelData
+                        serviceEndDate = EarlyLabelData
 
                     End If
                     'Set label date
@@ -392,7 +392,7 @@ Public Class hi_AntiCoagulation
                                 'patient commenced at end of audit period, only warfarin script is relevent
                                 If PeriodStart <= SVToolMain.AuditEnd Then
                                     'early warfarin dates used for 2nd and 3rd statements
-                                    pretendStartDate = PeriodStart
+                                    warfarinStartDate = PeriodStart
                                     SVToolMain.addNode(NodeName, SVToolMain.TreeIcon.first, PeriodStart.ToString("dd/MM/yyyy") & " - Warfarin Treatment Started", "Read code: " & readcoderow("ReadCode"), "Warfarin treatment started", Drawing.Color.DarkGreen, Nothing)
                                     'set the warfarin data to be found in the export criteria
                                     looper("WarfarinStarted") = "Pass"
@@ -434,7 +434,7 @@ Public Class hi_AntiCoagulation
                             For Each readcoderow In readcodedata
                                 StartDateAudit = readcoderow("StartDate")
                                 endDiv = StartDateAudit.Date
-                                If endDiv > pretendStartDate Then
+                                If endDiv > warfarinStartDate Then
                                     TreeStoppedNode = New TreeNode(endDiv.ToString("dd/MM/yyyy") & " - Warfarin treatment stopped")
                                     TreeStoppedNode.BackColor = Drawing.Color.Lavender
                                     NodeName.Nodes.Add(TreeStoppedNode)
@@ -468,7 +468,7 @@ Public Class hi_AntiCoagulation
                         End If
 
                         'Criteria 4 - target INR
-                        scriptResult = DoDateAudit(True, temptable, NodeName, ReadCodes.GetWhere("TargetINR"), "Target INR", "", False, pretendStartDate, SVToolMain.AuditEnd)
+                        scriptResult = DoDateAudit(True, temptable, NodeName, ReadCodes.GetWhere("TargetINR"), "Target INR", "", False, warfarinStartDate, SVToolMain.AuditEnd)
                         If scriptResult.pass Then
                             pointsTest += 1
                             looper("TargetINR") = "Pass"
@@ -477,7 +477,7 @@ Public Class hi_AntiCoagulation
                             looper("TargetINR") = "Fail"
                         End If
                         'criteria 5 - Duration of therapy
-                        scriptResult = DoDateAudit(True, temptable, NodeName, ReadCodes.GetWhere("Duration"), "Duration", "", False, pretendStartDate, SVToolMain.AuditEnd)
+                        scriptResult = DoDateAudit(True, temptable, NodeName, ReadCodes.GetWhere("Duration"), "Duration", "", False, warfarinStartDate, SVToolMain.AuditEnd)
                         If scriptResult.pass Then
                             pointsTest += 1
                             looper("Duration") = "Pass"
@@ -505,7 +505,7 @@ Public Class hi_AntiCoagulation
                         End If
 
                         'criteria 7 - therapy options
-                        scriptResult = DoDateAudit(True, temptable, NodeName, ReadCodes.GetWhere("TherapyRec"), "Anticoag therapy discussed", "", False, pretendStartDate, SVToolMain.AuditEnd)
+                        scriptResult = DoDateAudit(True, temptable, NodeName, ReadCodes.GetWhere("TherapyRec"), "Anticoag therapy discussed", "", False, warfarinStartDate, SVToolMain.AuditEnd)
                         If scriptResult.pass Then
                             pointsTest += 1
                             looper("TherapyRec") = "Pass"
@@ -604,18 +604,18 @@ Public Class hi_AntiCoagulation
                         End If
                     End If
                 Catch ex As Exception
-                    errorTitle = "<invalid surname>"
-                    errorMessage = "<invalid forename>"
-                    errorDate = "<invalid date of birth>"
+                    errorSurname = "<invalid surname>"
+                    errorForename = "<invalid forename>"
+                    errorDob = "<invalid date of birth>"
                     errorCHI = "<invalid CHInumber>"
 
-                    If Not IsDBNull(looper("Surname")) Then errorTitle = looper("Surname")
-                    If Not IsDBNull(looper("Forename")) Then errorMessage = looper("Forename")
+                    If Not IsDBNull(looper("Surname")) Then errorSurname = looper("Surname")
+                    If Not IsDBNull(looper("Forename")) Then errorForename = looper("Forename")
 
                     If Not IsDBNull(looper("DateOfBirth")) Then
                         If IsDate(looper("DateOfBirth")) Then
                             testDate = looper("DateOfBirth")
-                            errorDate = testDate.ToString("dd/MM/yyyy")
+                            errorDob = testDate.ToString("dd/MM/yyyy")
                         End If
                     End If
 
@@ -623,7 +623,7 @@ Public Class hi_AntiCoagulation
 
                     'newnode
                     Dim nn As New TreeNode
-                    nn.Text = errorTitle & "; " & errorMessage & "; DOB: " & errorDate & "; CHI: " & errorCHI
+                    nn.Text = errorSurname & "; " & errorForename & "; DOB: " & errorDob & "; CHI: " & errorCHI
                     nn.Tag = EScroSVNew.TreeInfo.ToolTipOnly(ex.Message, "")
                     UnhandledErrors.Nodes.Add(nn)
 
@@ -862,7 +862,7 @@ Public Class hi_AntiCoagulation
         Dim looper As DataRow
         Dim LabelDate As Date
         Dim OnRegister As Boolean
-        Dim pretendStartDate As Date
+        Dim serviceEndDate As Date
         Dim EarlyLabelData As Date
         Dim readcodedata() As DataRow
         Dim readcoderow As DataRow
@@ -932,7 +932,7 @@ Public Class hi_AntiCoagulation
                 End If
 
                 If PointsStrict1 Then
-                    If oneOffDate Then pretendStartDate = EarlyLabelData Else pretendStartDate = SVToolMain.AuditEnd
+                    If oneOffDate Then serviceEndDate = EarlyLabelData Else serviceEndDate = SVToolMain.AuditEnd
                     'add patient node to debug table
                     Dim DebugPatientNode As EScroSVNew.ServiceDebug.DebugPatient = antiCoagDebug.addPatient(PatientKey, LabelDate, readcodeAudit, EarlyLabelData, earlyReadCode)
 
