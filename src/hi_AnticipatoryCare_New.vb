@@ -323,7 +323,7 @@ Public Class hi_AnticipatoryCare_New
 
             'Polypharmacy Register
             rEvents = prrcs.Select(readcodes.GetWhere("Polypharmacy"), "StartDate DESC")
-            Dim PolyIncluded As Boolean = False
+            Dim polyNotRequired As Boolean = False
             ReviewDate = Nothing
             Dim Poly As TreeNode
             Dim NotRequired As RCData.ReadcodesRow()
@@ -335,15 +335,15 @@ Public Class hi_AnticipatoryCare_New
                 NotRequired = prrcs.Select(readcodes.GetWhere("PolyNotReq"), "StartDate DESC")
 
                 ' A "not required" code dated on or after the latest polypharmacy code sets
-                ' PolyIncluded, and the patient then skips the whole register section. For
+                ' polyNotRequired, and the patient then skips the whole register section. For
                 ' example, polypharmacy 01/05 with not-required 10/05 is skipped, but not-required
                 ' 01/04 keeps the patient.
                 If NotRequired.Length > 0 Then
                     Dim Date1 As Date = NotRequired(0).StartDate.Date
-                    If Date1 >= pr.PolyDate Then PolyIncluded = True
+                    If Date1 >= pr.PolyDate Then polyNotRequired = True
                 End If
 
-                If PolyIncluded = False Then
+                If polyNotRequired = False Then
                     'Proceed
                     If Not pr.CareHome Then
                         Me.counts.Total_Polypharmacy_Register.Incriment(1)
