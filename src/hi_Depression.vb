@@ -246,8 +246,8 @@ Public Class hi_Depression
         If AuditTable.Rows.Count > 0 Then
 
 
-            Dim totalPoints As Decimal = 100 / AuditTable.Rows.Count
-            Dim values As Decimal = 0
+            Dim progressStep As Decimal = 100 / AuditTable.Rows.Count
+            Dim progress As Decimal = 0
             Dim idx As String
 
             worker.ReportProgress(0)
@@ -271,7 +271,7 @@ Public Class hi_Depression
                     Dim points As Integer = 0
                     Dim Diagnosis As String = ""
                     Dim DiagnosisText As String = ""
-                    Dim GSHPass As Boolean = False
+                    Dim onAntidepressant As Boolean = False
                     Dim patientKey As String = pRow.Item("PatientKey")
                     Dim comment As String = ""
 
@@ -443,11 +443,11 @@ Public Class hi_Depression
                         'check for prescriptions during this financial year
                         Dim rows1() As DataRow = ScriptTable.Select("BNFCode LIKE '0403%'", "DateIssued DESC")
                         ' Takes the newest antidepressant script issued between startOfYear and
-                        ' the end date. One is enough to set GSHPass.
+                        ' the end date. One is enough to set onAntidepressant.
                         For Each sRow As RCData.ScriptsRow In rows1
                             If sRow.DateIssued.Date >= startOfYear And sRow.DateIssued <= lastscript Then
                                 AddNode(pNode, TreeIcon.Normal, String.Format("{0:d/MM/yyyy} - Prescribed {1}", sRow.DateIssued, sRow.DrugName), "BNF Code: " & sRow.BNFCode, "Antidepressant Prescriptions", Drawing.Color.DarkGray, Nothing)
-                                GSHPass = True
+                                onAntidepressant = True
                                 Exit For
                             End If
                         Next
@@ -499,7 +499,7 @@ Public Class hi_Depression
 
                         ' A mild diagnosis plus any antidepressant script this year moves the
                         ' patient to the lower payment in every CHP, not only North.
-                        If pRow("DiagSort") = "Mild" And GSHPass = True Then
+                        If pRow("DiagSort") = "Mild" And onAntidepressant = True Then
                             generalPayment = False
                             pRow("Script") = "m + a"
                         End If
@@ -744,8 +744,8 @@ Public Class hi_Depression
 
                 ' Each patient adds 100 / row count; for example, 8 rows add 12.5 each.
                 ' ReportProgress takes an Integer, so the running total is rounded on the way in.
-                values += totalPoints
-                worker.ReportProgress(values)
+                progress += progressStep
+                worker.ReportProgress(progress)
             Next
 
             'Do Output
@@ -1198,19 +1198,19 @@ Public Class hi_Depression
                         checkTill = tempDate.AddMonths(aimedLimit)
                     End If
 
-                    Dim planLastYear As Date = Nothing
+                    Dim previousDate As Date = Nothing
                     Dim linkedPlans As Integer = 0
 
                     If nextPlan <= RCrows.GetUpperBound(0) Then
-                        planLastYear = tempDate
+                        previousDate = tempDate
 
                         For j As Integer = nextPlan To RCrows.GetUpperBound(0)
                             Dim linkedDate As Date = CDate(RCrows(j).Item("StartDate")).Date
 
                             ' Rows on the same date as the previous one are counted once, so two
                             ' codes on one day add only one linked plan.
-                            If planLastYear <> linkedDate Then
-                                planLastYear = linkedDate
+                            If previousDate <> linkedDate Then
+                                previousDate = linkedDate
                                 If linkedDate > tempDate And linkedDate <= checkTill Then linkedPlans += 1
                             End If
                         Next
@@ -1308,17 +1308,17 @@ Public Class hi_Depression
         ' Each diagnosis has an active and an inactive node with the same label, because a
         ' TreeNode can sit under only one parent.
         Dim mild As New TreeNode("Mild")
-        Dim midld As New TreeNode("Mild")
+        Dim inactiveMild As New TreeNode("Mild")
         Dim moderate As New TreeNode("Moderate")
-        Dim mmoderate As New TreeNode("Moderate")
+        Dim inactiveModerate As New TreeNode("Moderate")
         Dim severe As New TreeNode("Severe")
-        Dim sevrere As New TreeNode("Severe")
+        Dim inactiveSevere As New TreeNode("Severe")
         Dim bipolar As New TreeNode("Bi-polar")
-        Dim bbipolar As New TreeNode("Bi-polar")
+        Dim inactiveBipolar As New TreeNode("Bi-polar")
         Dim other As New TreeNode("Other")
-        Dim oother As New TreeNode("Other")
+        Dim inactiveOther As New TreeNode("Other")
         Dim notRecorded As New TreeNode("Not recorded")
-        Dim nnotRecorded As New TreeNode("Not recorded")
+        Dim inactiveNotRecorded As New TreeNode("Not recorded")
 
         For Each sRow As DataRow In AuditTable.Select("Included = True AND Enabled = True", "Surname, Forename, DateOfBirth")
             Dim pNode As TreeNode = nodes.getNode(sRow.Item("NodeID"))
@@ -1330,17 +1330,17 @@ Public Class hi_Depression
             ' "Not recorded", goes to the last group.
             Select Case sRow.Item("DiagSort")
                 Case "Mild"
-                    If sRow.Item("Active") Then groupNode = mild Else groupNode = midld
+                    If sRow.Item("Active") Then groupNode = mild Else groupNode = inactiveMild
                 Case "Moderate"
-                    If sRow.Item("Active") Then groupNode = moderate Else groupNode = mmoderate
+                    If sRow.Item("Active") Then groupNode = moderate Else groupNode = inactiveModerate
                 Case "Severe"
-                    If sRow.Item("Active") Then groupNode = severe Else groupNode = sevrere
+                    If sRow.Item("Active") Then groupNode = severe Else groupNode = inactiveSevere
                 Case "Bi-polar"
-                    If sRow.Item("Active") Then groupNode = bipolar Else groupNode = bbipolar
+                    If sRow.Item("Active") Then groupNode = bipolar Else groupNode = inactiveBipolar
                 Case "Other"
-                    If sRow.Item("Active") Then groupNode = other Else groupNode = oother
+                    If sRow.Item("Active") Then groupNode = other Else groupNode = inactiveOther
                 Case Else
-                    If sRow.Item("Active") Then groupNode = notRecorded Else groupNode = nnotRecorded
+                    If sRow.Item("Active") Then groupNode = notRecorded Else groupNode = inactiveNotRecorded
             End Select
 
             groupNode.Nodes.Add(pNode)
@@ -1360,12 +1360,12 @@ Public Class hi_Depression
         End If
 
         Dim Reg1Extended As New TreeNode("Inactive")
-        If midld.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(midld)
-        If mmoderate.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(mmoderate)
-        If sevrere.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(sevrere)
-        If bbipolar.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(bbipolar)
-        If oother.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(oother)
-        If nnotRecorded.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(nnotRecorded)
+        If inactiveMild.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(inactiveMild)
+        If inactiveModerate.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(inactiveModerate)
+        If inactiveSevere.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(inactiveSevere)
+        If inactiveBipolar.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(inactiveBipolar)
+        If inactiveOther.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(inactiveOther)
+        If inactiveNotRecorded.Nodes.Count > 0 Then Reg1Extended.Nodes.Add(inactiveNotRecorded)
 
         If Reg1Extended.Nodes.Count > 0 Then
             Reg1Extended.Expand()
