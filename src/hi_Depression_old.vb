@@ -171,7 +171,7 @@ Public Class hi_Depression_old
 
 
     Public Overridable Function DoAudit(ByVal worker As System.ComponentModel.BackgroundWorker) As Integer
-        Dim Payment As Decimal = SVToolMain.ServiceControls.getBudget("Depression")
+        Dim budget As Decimal = SVToolMain.ServiceControls.getBudget("Depression")
 
         Dim HigherPayment As Decimal
         Dim LowerPayment As Decimal
@@ -240,7 +240,7 @@ Public Class hi_Depression_old
                     Dim P9count As Integer = 0
                     Dim readCode As String = ""
                     Dim ndescription As String = ""
-                    Dim HigherRate As Boolean = False
+                    Dim onAntidepressant As Boolean = False
                     Dim patientKey As String = selPatient("PatientKey")
                     Dim failText As String = ""
 
@@ -378,20 +378,20 @@ Public Class hi_Depression_old
 
                         Dim higherPayments As Boolean = True
 
-                        Dim PHQ9 As Date
-                        If tmpDate > SVToolMain.startOfYear Then PHQ9 = tmpDate.Date Else PHQ9 = SVToolMain.startOfYear
+                        Dim searchStart As Date
+                        If tmpDate > SVToolMain.startOfYear Then searchStart = tmpDate.Date Else searchStart = SVToolMain.startOfYear
 
                         '**************     CRITERIA 1  ************************************
 
                         Dim matches() As DataRow = ScriptsTable.Select("BNFCode LIKE '0403%'", "DateIssued DESC")
-                        For Each greenscript As RCData.ScriptsRow In matches
-                            If greenscript.DateIssued.Date >= SVToolMain.startOfYear And greenscript.DateIssued <= CompDate Then
+                        For Each antidepressantScript As RCData.ScriptsRow In matches
+                            If antidepressantScript.DateIssued.Date >= SVToolMain.startOfYear And antidepressantScript.DateIssued <= CompDate Then
 
-                                SVToolMain.addNode(pNode, SVToolMain.TreeIcon.Bullet, String.Format("{0:d/MM/yyyy} - Prescribed {1}", greenscript.DateIssued, greenscript.DrugName), "BNF Code: " & greenscript.BNFCode, "Antidepressant Prescriptions", Drawing.Color.DarkGray, Nothing)
-                                ' HigherRate alone does not lower the payment. That happens only
+                                SVToolMain.addNode(pNode, SVToolMain.TreeIcon.Bullet, String.Format("{0:d/MM/yyyy} - Prescribed {1}", antidepressantScript.DateIssued, antidepressantScript.DrugName), "BNF Code: " & antidepressantScript.BNFCode, "Antidepressant Prescriptions", Drawing.Color.DarkGray, Nothing)
+                                ' onAntidepressant alone does not lower the payment. That happens only
                                 ' when the diagnosis also turns out Mild.
                                 If SVToolMain.CHP = "North" And SVToolMain.AuditEnd >= CDate("2010/04/01") Then
-                                    HigherRate = True
+                                    onAntidepressant = True
                                 End If
 
 
@@ -403,9 +403,9 @@ Public Class hi_Depression_old
                         ' Only the first referral inside the episode is shown. In Mid it moves the
                         ' patient to the lower payment.
                         rows = RCTable.Select(ReadCodes.GetWhere("Self Help"), "StartDate DESC")
-                        For Each greenRC As RCData.ReadcodesRow In rows
-                            If greenRC.StartDate.Date >= EpNodeDate And greenRC.StartDate.Date <= CompDate Then
-                                SVToolMain.addNode(pNode, SVToolMain.TreeIcon.Bullet, greenRC.StartDate.ToString("dd/MM/yyyy") & " - Referred to Guided Self Help", "Read code: " & greenRC.Readcode, "Guided Self Help", Drawing.Color.DarkGray, Nothing)
+                        For Each selfHelpRow As RCData.ReadcodesRow In rows
+                            If selfHelpRow.StartDate.Date >= EpNodeDate And selfHelpRow.StartDate.Date <= CompDate Then
+                                SVToolMain.addNode(pNode, SVToolMain.TreeIcon.Bullet, selfHelpRow.StartDate.ToString("dd/MM/yyyy") & " - Referred to Guided Self Help", "Read code: " & selfHelpRow.Readcode, "Guided Self Help", Drawing.Color.DarkGray, Nothing)
 
                                 If SVToolMain.CHP = "Mid" Then
                                     higherPayments = False
@@ -469,14 +469,14 @@ Public Class hi_Depression_old
                         ' This relies on DiagSort being set in both branches above. In North a
                         ' mild diagnosis plus an antidepressant gives the lower payment, which is
                         ' 0 there.
-                        If (selPatient("DiagSort") = "Mild" And HigherRate) Then higherPayments = False : selPatient("Script") = "m + a"
+                        If (selPatient("DiagSort") = "Mild" And onAntidepressant) Then higherPayments = False : selPatient("Script") = "m + a"
 
                         result = DoDateAudit(RCTable, pNode, EpNodeDate, CompleteDate, ReadCodes.GetWhere("PHQ9"), "PHQ9", " - completed", " - not completed")
                         If result.pass Then
                             ' GetScore returns -1 when the value has no digits, and then PHQ9Score
                             ' is left unset.
-                            Dim greeny As Integer = GetScore(result.value)
-                            If greeny >= 0 Then selPatient("PHQ9Score") = greeny
+                            Dim phq9Score As Integer = GetScore(result.value)
+                            If phq9Score >= 0 Then selPatient("PHQ9Score") = phq9Score
                             P9count += 1
                             selPatient("PHQ9") = "Pass"
                             counts.Incriment(ActiveString & "PassPHQ9")
@@ -542,20 +542,20 @@ Public Class hi_Depression_old
                                     numPlans = "No plans"
                             End Select
 
-                            Dim upwhich As String
+                            Dim planRuleNote As String
 
                             'determine if the audit is for financial year 08/09 if so alter the message.
 
                             If SVToolMain.startOfYear = CDate("2008/04/01") Then
-                                upwhich = "Only management plans since the 1st of April 2008 are accepted."
+                                planRuleNote = "Only management plans since the 1st of April 2008 are accepted."
                             Else
-                                upwhich = "Management plans will only carry over from a previous financial year if the" & vbNewLine & "patient did not pass on management plans in that year."
+                                planRuleNote = "Management plans will only carry over from a previous financial year if the" & vbNewLine & "patient did not pass on management plans in that year."
                             End If
 
                             Dim expandString As String = ""
                             If ManPlan.HasManagementPlans Then expandString = vbNewLine & vbNewLine & "Expand to view all management plans during the current episode of care."
 
-                            ManNode = SVToolMain.addNode(pNode, SVToolMain.TreeIcon.management_plan_red, "Depression management plans" & " - " & numPlans & " recorded", "3 depression management plans are required inside a 6 month period to generate a claim" & vbNewLine & "in the financial year when the last plan is present." & vbNewLine & vbNewLine & upwhich & expandString, "Depression Management Plans", Drawing.Color.Red, Nothing)
+                            ManNode = SVToolMain.addNode(pNode, SVToolMain.TreeIcon.management_plan_red, "Depression management plans" & " - " & numPlans & " recorded", "3 depression management plans are required inside a 6 month period to generate a claim" & vbNewLine & "in the financial year when the last plan is present." & vbNewLine & vbNewLine & planRuleNote & expandString, "Depression Management Plans", Drawing.Color.Red, Nothing)
                             SVToolMain.addToFails(MainDataSet, ServiceName, "Depression management plans", numPlans & " recorded. At least 3 depression management plans are required inside a 6 month period to generate a claim in the financial year when the last plan is present. Only management plans since the 1st of April 2008 are accepted.", selPatient)
                             HasFails = True
                             selPatient("ManPlan") = numPlans
@@ -764,8 +764,8 @@ Public Class hi_Depression_old
             output.AddMoney("Possible additional unearned income if failing patients pass", HigherPayment * counts.GetCount("Inactive Failed Higher") + LowerPayment * counts.GetCount("Inactive Failed Lower"), True)
 
             ' The budget line is added only when a budget is set for the service.
-            If Not Payment = 0 Then
-                output.AddAnnualBudget(HigherPayment * counts.GetCount("Active Passed Higher") + LowerPayment * counts.GetCount("Active Passed Lower"), Payment)
+            If Not budget = 0 Then
+                output.AddAnnualBudget(HigherPayment * counts.GetCount("Active Passed Higher") + LowerPayment * counts.GetCount("Active Passed Lower"), budget)
             End If
 
 
@@ -787,7 +787,7 @@ Public Class hi_Depression_old
 
 
         ' The financial entry is added even when no patients were found, with zero counts.
-        SVToolMain.AddToFinancial(MainDataSet, ServiceName, counts.GetCount("Active Passed Higher") + counts.GetCount("Active Passed Lower"), Payment, HigherPayment * counts.GetCount("Active Passed Higher") + LowerPayment * counts.GetCount("Active Passed Lower"))
+        SVToolMain.AddToFinancial(MainDataSet, ServiceName, counts.GetCount("Active Passed Higher") + counts.GetCount("Active Passed Lower"), budget, HigherPayment * counts.GetCount("Active Passed Higher") + LowerPayment * counts.GetCount("Active Passed Lower"))
         TreeExcluded.Text = "Enhanced service complete before " & SVToolMain.startOfYear.ToString("dd/MM/yyyy")
         AuditState = True
 
@@ -889,13 +889,13 @@ Public Class hi_Depression_old
 
                         RCrows = RCTable.Select(ReadCodes.GetWhere("Self Help"), "StartDate DESC")
 
-                        For Each greenRC As RCData.ReadcodesRow In RCrows
+                        For Each selfHelpRow As RCData.ReadcodesRow In RCrows
                             Dim str1 As String = ""
-                            If greenRC.StartDate.Date >= EpNodeDate And greenRC.StartDate.Date <= ManSearchEnd Then
+                            If selfHelpRow.StartDate.Date >= EpNodeDate And selfHelpRow.StartDate.Date <= ManSearchEnd Then
                                 str1 = "Recorded during current episode of care - Lower payment"
                             End If
 
-                            .addEvent(greenRC.Readcode, greenRC.StartDate, "", greenRC.Source, str1)
+                            .addEvent(selfHelpRow.Readcode, selfHelpRow.StartDate, "", selfHelpRow.Source, str1)
                         Next
                     End With
                 ElseIf SVToolMain.CHP = "North" And SVToolMain.AuditEnd >= CDate("2010/04/01") Then
@@ -1466,7 +1466,7 @@ Public Class hi_Depression_old
                     ' end of February.
                     If DateAdd(DateInterval.Month, 6, SDate) > SearchEnd Then SearchTo = SearchEnd Else SearchTo = DateAdd(DateInterval.Month, 6, SDate)
                     StartDate = Nothing
-                    Dim risk As Integer = 0
+                    Dim linkedPlans As Integer = 0
 
                     'counts the later plans within 6 months of this plan
                     If X <= RCrows.GetUpperBound(0) Then
@@ -1478,7 +1478,7 @@ Public Class hi_Depression_old
 
                             If Not StartDate = GDate Then
                                 StartDate = GDate
-                                If GDate > SDate And GDate <= SearchTo Then risk += 1
+                                If GDate > SDate And GDate <= SearchTo Then linkedPlans += 1
                             End If
                         Next
                     End If
@@ -1486,8 +1486,8 @@ Public Class hi_Depression_old
 
                     ' Same-day duplicate rows reach here with the same date and the same count, so
                     ' overwriting the linked count is harmless.
-                    results.SetLinkedPlans(SDate, risk)
-                    If risk >= 2 Then results.Pass = True
+                    results.SetLinkedPlans(SDate, linkedPlans)
+                    If linkedPlans >= 2 Then results.Pass = True
                 End If
 
             Next
@@ -1567,18 +1567,18 @@ Public Class hi_Depression_old
     End Sub
 
     Private Sub GroupByPass()
-        Dim passednode As New Windows.Forms.TreeNode("Active patients")
-        passednode.Tag = TreeInfo.ToolTipOnly("Passed: " & (counts.GetCount("Active Passed Higher") + counts.GetCount("Active Passed Lower")).ToString & vbNewLine & "Failed: " & (counts.GetCount("Active Failed Higher") + counts.GetCount("Active Failed Lower")).ToString, "")
+        Dim activeNode As New Windows.Forms.TreeNode("Active patients")
+        activeNode.Tag = TreeInfo.ToolTipOnly("Passed: " & (counts.GetCount("Active Passed Higher") + counts.GetCount("Active Passed Lower")).ToString & vbNewLine & "Failed: " & (counts.GetCount("Active Failed Higher") + counts.GetCount("Active Failed Lower")).ToString, "")
         Dim failednode As TreeNode
-        Dim icon As TreeNode = New TreeNode("Passed (" & (counts.GetCount("Active Passed Higher") + counts.GetCount("Active Passed Lower")).ToString & ")")
-        icon.ImageIndex = SVToolMain.TreeIcon.management_plan
-        icon.SelectedImageIndex = SVToolMain.TreeIcon.management_plan
+        Dim activePassedNode As TreeNode = New TreeNode("Passed (" & (counts.GetCount("Active Passed Higher") + counts.GetCount("Active Passed Lower")).ToString & ")")
+        activePassedNode.ImageIndex = SVToolMain.TreeIcon.management_plan
+        activePassedNode.SelectedImageIndex = SVToolMain.TreeIcon.management_plan
         failednode = New TreeNode("Failed (" & (counts.GetCount("Active Failed Higher") + counts.GetCount("Active Failed Lower")).ToString & ")")
         failednode.ImageIndex = SVToolMain.TreeIcon.management_plan_red
         failednode.SelectedImageIndex = SVToolMain.TreeIcon.management_plan_red
 
-        Dim failedInactive As New TreeNode("Inactive patients")
-        failedInactive.Tag = TreeInfo.ToolTipOnly("For a patient to be valid for a claim they must either have completed the" & vbNewLine & "enhanced service this financial year or have their treatment extended" & vbNewLine & "Passed: " & (counts.GetCount("Inactive Passed Higher") + counts.GetCount("Inactive Passed Lower")).ToString & vbNewLine & "Failed: " & (counts.GetCount("Inactive Failed Higher") + counts.GetCount("Inactive Failed Lower")).ToString, "Inactive Patients")
+        Dim inactiveNode As New TreeNode("Inactive patients")
+        inactiveNode.Tag = TreeInfo.ToolTipOnly("For a patient to be valid for a claim they must either have completed the" & vbNewLine & "enhanced service this financial year or have their treatment extended" & vbNewLine & "Passed: " & (counts.GetCount("Inactive Passed Higher") + counts.GetCount("Inactive Passed Lower")).ToString & vbNewLine & "Failed: " & (counts.GetCount("Inactive Failed Higher") + counts.GetCount("Inactive Failed Lower")).ToString, "Inactive Patients")
         Dim passednodeInactive As TreeNode
         passednodeInactive = New TreeNode("Passed (" & (counts.GetCount("Inactive Passed Higher") + counts.GetCount("Inactive Passed Lower")).ToString & ")")
         passednodeInactive.ImageIndex = SVToolMain.TreeIcon.management_plan
@@ -1588,24 +1588,24 @@ Public Class hi_Depression_old
         failednodeInactive.SelectedImageIndex = SVToolMain.TreeIcon.management_plan_red
 
 
-        Dim activetap() As DataRow = AuditTable.Select("Included = True AND Enabled = True", "Surname, Forename, DateOfBirth")
-        For Each aDatarow As DataRow In activetap
+        Dim includedRows() As DataRow = AuditTable.Select("Included = True AND Enabled = True", "Surname, Forename, DateOfBirth")
+        For Each aDatarow As DataRow In includedRows
             Dim pointer As TreeNode = nodes.getNode(aDatarow("NodeID"))
             pointer.Collapse()
             If aDatarow("Active") = True Then
-                If aDatarow("Pass") = True Then icon.Nodes.Add(pointer) Else failednode.Nodes.Add(pointer)
+                If aDatarow("Pass") = True Then activePassedNode.Nodes.Add(pointer) Else failednode.Nodes.Add(pointer)
             Else
                 If aDatarow("Pass") = True Then passednodeInactive.Nodes.Add(pointer) Else failednodeInactive.Nodes.Add(pointer)
             End If
         Next
 
-        If icon.Nodes.Count > 0 Then passednode.Nodes.Add(icon)
-        If failednode.Nodes.Count > 0 Then passednode.Nodes.Add(failednode)
-        If passednode.Nodes.Count > 0 Then passednode.Expand() : Tab.addNode(passednode)
+        If activePassedNode.Nodes.Count > 0 Then activeNode.Nodes.Add(activePassedNode)
+        If failednode.Nodes.Count > 0 Then activeNode.Nodes.Add(failednode)
+        If activeNode.Nodes.Count > 0 Then activeNode.Expand() : Tab.addNode(activeNode)
 
-        If passednodeInactive.Nodes.Count > 0 Then failedInactive.Nodes.Add(passednodeInactive)
-        If failednodeInactive.Nodes.Count > 0 Then failedInactive.Nodes.Add(failednodeInactive)
-        If failedInactive.Nodes.Count > 0 Then failedInactive.Expand() : Tab.addNode(failedInactive)
+        If passednodeInactive.Nodes.Count > 0 Then inactiveNode.Nodes.Add(passednodeInactive)
+        If failednodeInactive.Nodes.Count > 0 Then inactiveNode.Nodes.Add(failednodeInactive)
+        If inactiveNode.Nodes.Count > 0 Then inactiveNode.Expand() : Tab.addNode(inactiveNode)
     End Sub
 
     Private Sub GroupByAtoZ()
@@ -1615,8 +1615,8 @@ Public Class hi_Depression_old
         inactivenode.Tag = TreeInfo.ToolTipOnly("Passed: " & (counts.GetCount("Inactive Passed Higher") + counts.GetCount("Inactive Passed Lower")).ToString & vbNewLine & "Failed: " & (counts.GetCount("Inactive Failed Higher") + counts.GetCount("Inactive Failed Lower")).ToString, "")
 
 
-        Dim activetap() As DataRow = AuditTable.Select("Included = True AND Enabled = True", "Surname, Forename, DateOfBirth")
-        For Each aDatarow As DataRow In activetap
+        Dim includedRows() As DataRow = AuditTable.Select("Included = True AND Enabled = True", "Surname, Forename, DateOfBirth")
+        For Each aDatarow As DataRow In includedRows
             Dim pointer As TreeNode = nodes.getNode(aDatarow("NodeID"))
             pointer.Collapse()
             If aDatarow("Active") = True Then activenode.Nodes.Add(pointer) Else inactivenode.Nodes.Add(pointer)
@@ -1645,8 +1645,8 @@ Public Class hi_Depression_old
         Dim unknownnodeinactive As New TreeNode("Not recorded")
         Dim targetNode As TreeNode
 
-        Dim activetap() As DataRow = AuditTable.Select("Included = True AND Enabled = True", "Surname, Forename, DateOfBirth")
-        For Each aDatarow As DataRow In activetap
+        Dim includedRows() As DataRow = AuditTable.Select("Included = True AND Enabled = True", "Surname, Forename, DateOfBirth")
+        For Each aDatarow As DataRow In includedRows
 
 
             Dim pointer As TreeNode = nodes.getNode(aDatarow("NodeID"))
