@@ -571,7 +571,7 @@ Public Class hi_Diabetes_new
         ' only within six weeks of year end, and only when the audit runs to year end.
         readcodes.Add("UrinMicro", "", 1, "46N4.", "46TC.", "46TD.", "44lD.")
         readcodes.Add("UrinMicro", "", 2, "4674.", "4675.", "4676.", "4678.")
-        ' The flag becomes CarePlan: 1 exempts ACE/A2, while 2 and 3 require it. Flag 3 alone also
+        ' The flag becomes AlbuminStage: 1 exempts ACE/A2, while 2 and 3 require it. Flag 3 alone also
         ' passes urinary microalbumin.
         readcodes.Add("Albumin", "Urine Protein Normal", 1, "46N1.")
         readcodes.Add("Albumin", "Microalbuminuria", 2, "R1103", "C10EL", "C10FM")
@@ -622,7 +622,7 @@ Public Class hi_Diabetes_new
         ' date. Six-monthly items are due at their result plus 6 months, yearly ones at plus 12.
         ' Any criterion with no result sets it to a month ago.
         Dim NextResultDate As Date = Now.AddYears(2).Date
-        Dim CarePlan As Integer
+        Dim AlbuminStage As Integer
         Dim OnInsulin As Boolean = False
         Dim PracticeInsulin As Boolean = False
         Dim screeningPassed As Integer = 0
@@ -1180,18 +1180,18 @@ Public Class hi_Diabetes_new
                 AddFail("Management: Albumin Excretion Stage", ret.FailReason, PatientRow)
                 PatientRow("Scr_Albumin") = "Fail"
             End If
-            ' With no albumin stage recorded, CarePlan stays 1, the same flag as urine protein
+            ' With no albumin stage recorded, AlbuminStage stays 1, the same flag as urine protein
             ' normal, so ACE/A2 is then not required. Flags 2 and 3 (microalbuminuria,
             ' albuminuria) require it.
-            CarePlan = 1
-            If Not ret.ReadCode = "" Then CarePlan = readcodes.GetFlag(ret.ReadCode)
+            AlbuminStage = 1
+            If Not ret.ReadCode = "" Then AlbuminStage = readcodes.GetFlag(ret.ReadCode)
 
             '#16 AceARB
             'Criteria passed if recieving either ACE or A2 or they have given a reason for not using either, No need to address the issue of one being contraindicated in this after this date though, the system should handle that, otherwise we are left with a busy farmers problem and if a patient is intolerant to one that the system should not be questioning our decision
             'Code flags for item #16
             'ACE inhibitor prophylaxis
             Dim ACEpresc As New EScroSVNew.EnhancedService.AuditResult, ACEnot As New EScroSVNew.EnhancedService.AuditResult, A2not As New EScroSVNew.EnhancedService.AuditResult
-            If CarePlan = 1 Then
+            If AlbuminStage = 1 Then
                 ACEpresc.pass = True
                 Dim Description As String, Comment As String
                 Description = "Urine Protein Normal"
@@ -1249,7 +1249,7 @@ Public Class hi_Diabetes_new
                     End If
                 End If
             End If
-            ' Passes on a recent ACE/A2 code, on the CarePlan exemption (which also sets
+            ' Passes on a recent ACE/A2 code, on the AlbuminStage exemption (which also sets
             ' ACEpresc.pass), or on reasons recorded for both drugs.
             If ACEpresc.pass Or (ACEnot.pass And A2not.pass) Then
                 screeningPassed += 1
@@ -1576,14 +1576,14 @@ Public Class hi_Diabetes_new
                     DebugDate("Screening criteria 14: Alcohol Consumption", FifteenStart, AuditEnd, p, PatientsRCs, readcodes.GetWhere("Alcohol"))
                     'Screening criteria #15
                     r_monthAudit = DebugDate("Screening criteria 15: Albumin Excretion Stage", FifteenStart, AuditEnd, p, PatientsRCs, readcodes.GetWhere("Albumin"))
-                    Dim CarePlan As Integer = 1
-                    If Not r_monthAudit.ReadCode = "" Then CarePlan = readcodes.GetFlag(r_monthAudit.ReadCode)
+                    Dim AlbuminStage As Integer = 1
+                    If Not r_monthAudit.ReadCode = "" Then AlbuminStage = readcodes.GetFlag(r_monthAudit.ReadCode)
 
                     '#16 AceARB
                     'Criteria passed if recieving either ACE or A2 or they have given a reason for not using either, No need to address the issue of one being contraindicated in this after this date though, the system should handle that, otherwise we are left with a busy farmers problem and if a patient is intolerant to one that the system should not be questioning our decision
                     'Code flags for item #16
                     Dim ACEpresc As Boolean = False
-                    If CarePlan = 1 Then
+                    If AlbuminStage = 1 Then
                         debug = p.newCriteria("Screening criteria 16: ACE/A2 not required, urine protein normal", "")
                         debug.passed = True
                     Else
