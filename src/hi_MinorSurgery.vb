@@ -570,7 +570,7 @@ Public Class hi_MinorSurgery
 
                                 Dim proctype As String = ""
 
-                                Dim discountRow() As DataRow
+                                Dim consentRows() As DataRow
                                 Dim discountType As String = ""
 
                                 Dim procedureValue As Double = 0
@@ -582,7 +582,7 @@ Public Class hi_MinorSurgery
 
                                 ' The default is an empty array, so a type number outside the
                                 ' cases below has no consent rows to check and its consent fails.
-                                discountRow = New DataRow() {}
+                                consentRows = New DataRow() {}
 
                                 Select Case mysProcedure
                                     Case 1
@@ -593,7 +593,7 @@ Public Class hi_MinorSurgery
                                         procedureValue = PaymentCut
                                         ' Incision, excision and injection are checked against
                                         ' Consent group 1 codes. The implant cases use group 2.
-                                        discountRow = consentRows1ndary
+                                        consentRows = consentRows1ndary
                                         procedure2Type = ServNameInc
                                     Case 2
                                         row("Procedure") = "Excision"
@@ -601,7 +601,7 @@ Public Class hi_MinorSurgery
                                         proctype = ServNameExc
                                         discountType = ""
                                         procedureValue = PaymentCut
-                                        discountRow = consentRows1ndary
+                                        consentRows = consentRows1ndary
                                         procedure2Type = ServNameExc
                                     Case 3
                                         row("Procedure") = "Injection"
@@ -609,14 +609,14 @@ Public Class hi_MinorSurgery
                                         proctype = ServNameInj
                                         discountType = ""
                                         procedureValue = PaymentInj
-                                        discountRow = consentRows1ndary
+                                        consentRows = consentRows1ndary
                                         procedure2Type = ServNameInj
                                     Case 5
                                         row("Procedure") = "Subcut Contraceptive Insertion"
                                         counts.Incriment("ImplanonIns")
                                         proctype = ServNameImpIns
                                         discountType = ""
-                                        discountRow = consentRows2ndary
+                                        consentRows = consentRows2ndary
                                         procedureValue = PaymentIUCDfit
                                         procedure2Type = "Subcut Contraceptive Insertion"
                                     Case 6
@@ -624,7 +624,7 @@ Public Class hi_MinorSurgery
                                         counts.Incriment("ImplanonRem")
                                         proctype = ServNameImpRem
                                         discountType = ""
-                                        discountRow = consentRows2ndary
+                                        consentRows = consentRows2ndary
                                         procedureValue = PaymentCut
                                         procedure2Type = "Subcut Contraceptive Removal"
                                 End Select
@@ -632,11 +632,11 @@ Public Class hi_MinorSurgery
                                 'Check Consent
                                 Dim consentExistsInLastMonths = False
 
-                                For Each discountRowRecord In discountRow
+                                For Each consentRow In consentRows
 
-                                    Dim discountDate As Date
+                                    Dim consentDate As Date
 
-                                    discountDate = CDate(discountRowRecord("StartDate")).Date
+                                    consentDate = CDate(consentRow("StartDate")).Date
 
                                     ' The window is inclusive at both ends. With the procedure on
                                     ' day D, consent dated D-28 through D passes, which is 29
@@ -644,10 +644,10 @@ Public Class hi_MinorSurgery
                                     ' fails. Because the consent rows are sorted newest first, the
                                     ' first hit is the latest qualifying consent, and Exit For
                                     ' keeps it.
-                                    If (discountDate >= ESDate.AddDays(-28)) And (discountDate <= ESDate) Then
+                                    If (consentDate >= ESDate.AddDays(-28)) And (consentDate <= ESDate) Then
 
-                                        proc.ConsentDate = discountDate
-                                        proc.ConsentReadCode = discountRowRecord("Readcode")
+                                        proc.ConsentDate = consentDate
+                                        proc.ConsentReadCode = consentRow("Readcode")
 
                                         consentExistsInLastMonths = True
                                         Exit For
