@@ -265,12 +265,12 @@ Public Class hi_MinorInjury
         Dim ReadCode, SeenByClinicianCode As String
         Dim node As TreeNode
         Dim info As TreeInfo
-        Dim actualPayment As Integer
-        Dim budget As Decimal
+        Dim injuryCount As Integer
+        Dim income As Decimal
         Dim Start As DateTime = Now()
 
         ' Retrieve service controls for payment
-        Dim paymentRate As Decimal = getBudget("MinorInjury")
+        Dim annualBudget As Decimal = getBudget("MinorInjury")
 
         ' fill datatables relevent to audit
 
@@ -538,17 +538,17 @@ Public Class hi_MinorInjury
             SetStatusText("Minor Injury: Audit complete!")
 
             'set the number of injuries and the payment due
-            actualPayment = counts.GetCount("passed") + counts.GetCount("failed")
+            injuryCount = counts.GetCount("passed") + counts.GetCount("failed")
             ' Same rate as the Payment constant.
-            budget = actualPayment * 53.28D
+            income = injuryCount * 53.28D
 
             output.AddSummary(ServiceName)
-            output.AddSummary("Number of Minor Injuries during this financial year", actualPayment)
+            output.AddSummary("Number of Minor Injuries during this financial year", injuryCount)
             output.AddMoney("Budget", True)
-            output.AddMoney("Annual Budget", paymentRate)
-            ' With a zero rate the comparison against the annual budget is left out.
-            If paymentRate <> 0 Then
-                output.AddAnnualBudget(budget, paymentRate)
+            output.AddMoney("Annual Budget", annualBudget)
+            ' With a zero annual budget the comparison against it is left out.
+            If annualBudget <> 0 Then
+                output.AddAnnualBudget(income, annualBudget)
             End If
 
         Else
@@ -557,9 +557,9 @@ Public Class hi_MinorInjury
             SetStatusText("Minor Injury: Audit skipped - no patients found")
         End If
 
-        ' Runs even when no patients were found; actualPayment and budget then keep their default
+        ' Runs even when no patients were found; injuryCount and income then keep their default
         ' of zero.
-        AddToFinancial(MainDataSet, ServiceName, actualPayment, paymentRate, budget)
+        AddToFinancial(MainDataSet, ServiceName, injuryCount, annualBudget, income)
 
         ' Set even after an empty audit so that createNodes and ToggleErrors can redraw the tab.
         AuditState = True
@@ -597,15 +597,15 @@ Public Class hi_MinorInjury
 
         ' create new tree
         Dim fullTree As New TreeNode
-        Dim diagnosis1 As Boolean
+        Dim passed As Boolean
         Dim node As TreeNode
 
         ' Loop through datatable, create patient nodes and add to the full tree.
         For Each surv As DataRow In AuditTable.Select("Enabled = True", "Surname, Forename, DateOfBirth")
-            diagnosis1 = surv("Pass")
+            passed = surv("Pass")
             node = nodes.getNode(surv("NodeID"))
             node.Collapse()
-            If diagnosis1 = True Then
+            If passed = True Then
                 node.ImageIndex = 0
                 node.SelectedImageIndex = 0
             Else
@@ -779,14 +779,14 @@ Public Class hi_MinorInjury
             ' For each Examination rows in the DB for the current patient, add it
             ' to the current view
 
-            Dim pcq As ServiceDebug.DebugPatient
+            Dim patientDebug As ServiceDebug.DebugPatient
             For Each row As DataRow In Examination
 
                 Dim ServiceDate As Date = CDate(row.Item("StartDate"))
                 ' The time of day is dropped, as DoAudit does for the service date.
                 Dim ServiceDate2 As Date = ServiceDate.Date
                 Dim ReadCode As String = row.Item("Readcode")
-                pcq = minorInjuryDebug.addPatient(patientKey, ServiceDate2, ReadCode)
+                patientDebug = minorInjuryDebug.addPatient(patientKey, ServiceDate2, ReadCode)
 
             Next
 
