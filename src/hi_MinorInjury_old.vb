@@ -616,7 +616,7 @@ Public Class hi_MinorInjury_old
         Dim payment As Decimal
 
         Dim rptForm As New Reports
-        Dim ageReport As New hi_MinorInjuryPayment
+        Dim paymentReport As New hi_MinorInjuryPayment
         Dim CHP As String = SVToolMain.CHP
         ' Same rate rule as DoAudit. The two must stay in step so the report agrees with the audit
         ' totals.
@@ -626,14 +626,14 @@ Public Class hi_MinorInjury_old
             payment = PaymentOther
         End If
         rptForm.Text = "EScro SV - Minor Injury Payment Report"
-        rptForm.CrystalReportViewer1.ReportSource = ageReport
+        rptForm.CrystalReportViewer1.ReportSource = paymentReport
         ' The report reads AuditTable, so it shows no rows before DoAudit has filled it.
-        ageReport.SetDataSource(AuditTable)
-        ageReport.ParameterFields.Item("PracticeName").CurrentValues.AddValue(SVToolMain.PracticeName)
-        ageReport.ParameterFields.Item("PracticeCode").CurrentValues.AddValue(SVToolMain.PracticeCode)
-        ageReport.ParameterFields.Item("Payment").CurrentValues.AddValue(payment)
-        ageReport.ParameterFields.Item("AuditStart").CurrentValues.AddValue(SVToolMain.AuditStart)
-        ageReport.ParameterFields.Item("AuditEnd").CurrentValues.AddValue(SVToolMain.AuditEnd)
+        paymentReport.SetDataSource(AuditTable)
+        paymentReport.ParameterFields.Item("PracticeName").CurrentValues.AddValue(SVToolMain.PracticeName)
+        paymentReport.ParameterFields.Item("PracticeCode").CurrentValues.AddValue(SVToolMain.PracticeCode)
+        paymentReport.ParameterFields.Item("Payment").CurrentValues.AddValue(payment)
+        paymentReport.ParameterFields.Item("AuditStart").CurrentValues.AddValue(SVToolMain.AuditStart)
+        paymentReport.ParameterFields.Item("AuditEnd").CurrentValues.AddValue(SVToolMain.AuditEnd)
         rptForm.Show()
     End Sub
 
