@@ -490,8 +490,8 @@ Public Class hi_IUCD_old
                     If Not IsDBNull(ar("Forename")) Then fn = ar("Forename")
                     If Not IsDBNull(ar("DateOfBirth")) Then
                         If IsDate(ar("DateOfBirth")) Then
-                            Dim stDate As Date = ar("DateOfBirth")
-                            dob = stDate.ToString("dd/MM/yyyy")
+                            Dim birthDate As Date = ar("DateOfBirth")
+                            dob = birthDate.ToString("dd/MM/yyyy")
                         End If
                     End If
                     If Not IsDBNull(ar("CHINumber")) Then putCHI = ar("CHINumber")
