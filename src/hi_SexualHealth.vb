@@ -839,13 +839,13 @@ Public Class hi_SexualHealth
                 Dim stoppedDate As Date = Nothing
                 Dim StoppedRows() As DataRow = relevantRows.Select(readcodes.GetWhere("Stopped"), "StartDate ASC")
                 If StoppedRows.Length > 0 Then
-                    For thisStoppedDate As Integer = 0 To StoppedRows.Length - 1
-                        Dim thisDate As Date = CDate(StoppedRows(thisStoppedDate).Item("StartDate")).Date
+                    For stoppedIndex As Integer = 0 To StoppedRows.Length - 1
+                        Dim thisDate As Date = CDate(StoppedRows(stoppedIndex).Item("StartDate")).Date
                         ' This compares dates only and has no 90-day start-of-year exclusion.
                         ' An episode kept here can differ from the one DoAudit kept.
                         If thisDate > TriggerDateDebug Then
-                            stoppedRC = StoppedRows(thisStoppedDate).Item("ReadCode")
-                            Dim ReadCodeFlag As Integer = readcodes.GetFlag(StoppedRows(thisStoppedDate).Item("ReadCode"))
+                            stoppedRC = StoppedRows(stoppedIndex).Item("ReadCode")
+                            Dim ReadCodeFlag As Integer = readcodes.GetFlag(StoppedRows(stoppedIndex).Item("ReadCode"))
                             If ReadCodeFlag = 1 Then
                                 stoppedDate = thisDate
                             Else
