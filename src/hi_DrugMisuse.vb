@@ -423,16 +423,16 @@ Public Class hi_DrugMisuse
 
                         '' get the last valid result, or audit end date
                         '' then pass these values to the exists function
-                        Dim validresult As Date
+                        Dim windowEnd As Date
                         Dim Result As ExistsResult
 
                         ' resultDate is never assigned above, so the window always ends at
                         ' AuditEnd. This holds even for a patient whose stop code falls inside the
                         ' year.
-                        If resultDate = Nothing Then validresult = AuditEnd Else validresult = resultDate
+                        If resultDate = Nothing Then windowEnd = AuditEnd Else windowEnd = resultDate
 
                         '' Audit the HepB status
-                        Result = DoExistsAudit(True, readLinks, node, readcodes.GetWhere("HepB"), "Hep B status", ClaimDate, validresult, False)
+                        Result = DoExistsAudit(True, readLinks, node, readcodes.GetWhere("HepB"), "Hep B status", ClaimDate, windowEnd, False)
                         If Result.pass Then
                             Points += 1
                             counts.Incriment("passHepB")
@@ -445,7 +445,7 @@ Public Class hi_DrugMisuse
                         End If
 
                         '' audit that a management plan has been agreed 
-                        Result = DoExistsAudit(True, readLinks, node, readcodes.GetWhere("ManPlanAgreed"), "Management Plan", ClaimDate, validresult, False)
+                        Result = DoExistsAudit(True, readLinks, node, readcodes.GetWhere("ManPlanAgreed"), "Management Plan", ClaimDate, windowEnd, False)
                         If Result.pass Then
                             Dim reviewsList As String = ""
 
@@ -493,7 +493,7 @@ Public Class hi_DrugMisuse
                                 For Each readlink As DataRow In readsubset
 
                                     Dim reviewDate As Date = CDate(readlink.Item("StartDate")).Date
-                                    If (reviewDate >= FirstReview) And (reviewDate <= validresult) Then
+                                    If (reviewDate >= FirstReview) And (reviewDate <= windowEnd) Then
                                         ' dont let second review be the same date as first
                                         '' otherwise whoever a review more than once on the same day will still get paid for it
                                         If reviewDate <> testDate Then
@@ -799,18 +799,18 @@ Public Class hi_DrugMisuse
 
                     pDebug = drugMisuseDebug.addPatient(PatientKey, claimDate, readcode, stopDate, stopCode)
 
-                    Dim validresult As Date
+                    Dim windowEnd As Date
                     Dim result As ExistsResult
 
                     ' A patient with a stop code is checked only up to the stop date. Otherwise
                     ' the window runs to the end of the audit.
-                    If stopDate = Nothing Then validresult = EScroSVNew.SVToolMain.AuditEnd Else validresult = stopDate
+                    If stopDate = Nothing Then windowEnd = EScroSVNew.SVToolMain.AuditEnd Else windowEnd = stopDate
 
                     ' audit the HepB status
-                    DebugExists(readLinks, pDebug, readcodes.GetWhere("HepB"), "Hep B immunisation status", claimDate, validresult)
+                    DebugExists(readLinks, pDebug, readcodes.GetWhere("HepB"), "Hep B immunisation status", claimDate, windowEnd)
 
                     ' audit does have management plan agreed
-                    result = DebugExists(readLinks, pDebug, readcodes.GetWhere("ManPlanAgreed"), "Management Plan Agreed", claimDate, validresult)
+                    result = DebugExists(readLinks, pDebug, readcodes.GetWhere("ManPlanAgreed"), "Management Plan Agreed", claimDate, windowEnd)
 
                     readsubset = readLinks.Select(readcodes.GetWhere("ManPlanReviewed"), "StartDate")
                     Dim dCriteria As EScroSVNew.ServiceDebug.debugCriteria = pDebug.newCriteria("Management Plan Reviews", readcodes.GetWhere("ManPlanReviewed"))
@@ -851,7 +851,7 @@ Public Class hi_DrugMisuse
                                     End If
                                 End If
 
-                                If (reviewDate >= FirstReview) And (reviewDate <= validresult) Then
+                                If (reviewDate >= FirstReview) And (reviewDate <= windowEnd) Then
                                     If reviewDate = testDate Then
                                         passed = "Skipped: duplicate entry"
                                     Else
@@ -882,7 +882,7 @@ Public Class hi_DrugMisuse
 
                             For Each readlink As EScroSVNew.RCData.ReadcodesRow In readsubset
                                 Dim passed As String = ""
-                                If readlink.StartDate.Date >= claimDate And readlink.StartDate.Date <= validresult Then
+                                If readlink.StartDate.Date >= claimDate And readlink.StartDate.Date <= windowEnd Then
                                     If readlink.StartDate.Date < EScroSVNew.SVToolMain.startOfYear Then
                                         passed = "Skipped: Not in current financial year"
                                     Else
