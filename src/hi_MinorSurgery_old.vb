@@ -965,9 +965,9 @@ Public Class hi_MinorSurgery_old
             output.AddSummary("Failed", counts.GetCount("ImplanonRemFail"), True)
 
             'Criteria failures
-            Dim IneligibleIncidents As Integer = counts.GetCount("Pass") + counts.GetCount("Fail")
-            output.AddCriteria("Consent", counts.GetCount("Consent"), IneligibleIncidents - counts.GetCount("Consent"))
-            output.AddCriteria("Procedure", counts.GetCount("Procedure"), IneligibleIncidents - counts.GetCount("Procedure"))
+            Dim totalIncidents As Integer = counts.GetCount("Pass") + counts.GetCount("Fail")
+            output.AddCriteria("Consent", counts.GetCount("Consent"), totalIncidents - counts.GetCount("Consent"))
+            output.AddCriteria("Procedure", counts.GetCount("Procedure"), totalIncidents - counts.GetCount("Procedure"))
 
             'Payment Information outputs
             output.AddMoney("Minor Surgery", True)
