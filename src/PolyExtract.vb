@@ -13,10 +13,10 @@ Module PolyExtract
     Public Function poptriggers2(ByVal readcodes As String, ByVal fillTable As DataTable, ByVal connection As OleDb.OleDbConnection, Optional ByVal All As Boolean = True) As Boolean
         'StartDate is either the value of the StartDate sql field or if that is null just the recorded date
         'We take the StartDate or recoded date if we have no startdate
-        Dim EndDate As Date
-        Dim StartDate As Date = Now
-        Dim auditStartDate As String = EndDate.ToString("yyyy-MM-dd")
-        Dim AuditEndDate As String = StartDate.ToString("yyyy-MM-dd")
+        Dim windowStart As Date
+        Dim windowEnd As Date = Now
+        Dim auditStartDate As String = windowStart.ToString("yyyy-MM-dd")
+        Dim AuditEndDate As String = windowEnd.ToString("yyyy-MM-dd")
 
         Dim success As Boolean = True
         Dim ptsScript As String = ""
@@ -50,7 +50,7 @@ Module PolyExtract
                 ' The time is dropped before comparing with Now, so an event dated today still
                 ' passes and later events are skipped.
                 rDate = CDate(rdr.Item("StartDate")).Date
-                If rDate <= StartDate Then
+                If rDate <= windowEnd Then
                     Try
                         Dim row As DataRow = fillTable.NewRow()
                         row.Item("PatientKey") = rdr.Item("patientKey")

@@ -287,11 +287,11 @@ Module hi_basket_audit
     Public Function poptriggers2(ByVal readcodes As String, ByVal fillTable As DataTable, ByVal connection As OleDbConnection, Optional ByVal All As Boolean = True) As Boolean
 
         ' The window start is fixed here and is not taken from AuditStart.
-        Dim CurrentEndDate As New Date(2010, 4, 1)
-        Dim CurrentStartDate As Date
+        Dim windowStart As New Date(2010, 4, 1)
+        Dim windowEnd As Date
 
 
-        CurrentStartDate = Now
+        windowEnd = Now
 
         Dim PopSQL As String
         Dim PopulateCommand As OleDbCommand
@@ -346,7 +346,7 @@ Module hi_basket_audit
 
                 ' EventDate is cut to midnight but the upper bound is Now with its time, so events
                 ' dated today still pass; both ends are inclusive.
-                If EventDate >= CurrentEndDate And EventDate <= CurrentStartDate Then
+                If EventDate >= windowStart And EventDate <= windowEnd Then
                     Try
 
                         Dim FillRow As DataRow = fillTable.NewRow()
