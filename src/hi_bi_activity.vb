@@ -13,7 +13,7 @@ Module hi_bi_activity
         Dim sql As String
         Dim fromdate As String
         Dim todate As String
-        Dim enddate As Date
+        Dim eventDay As Date
         fromdate = startdate.ToString("yyyy-MM-dd")
         todate = currentDate.ToString("yyyy-MM-dd")
         Dim stat As Boolean = True
@@ -95,11 +95,11 @@ Module hi_bi_activity
                 ' StartDate falls back to DateRecorded in the query. If both are null, CDate
                 ' throws, the outer handler ends the whole read, and the function returns False.
                 thedate = CDate(dr.Item("StartDate"))
-                enddate = thedate.Date
+                eventDay = thedate.Date
 
-                ' enddate has no time part but currentDate includes the time. An event dated today
+                ' eventDay has no time part but currentDate includes the time. An event dated today
                 ' is kept and any later one is dropped.
-                If enddate <= currentDate Then
+                If eventDay <= currentDate Then
                     ' we have an event up to the current date so insert it into the activity table on the start date
                     Try
                         r = fillTable.NewRow
@@ -119,7 +119,7 @@ Module hi_bi_activity
                         r.Item("Readcode") = dr.Item("Readcode")
                         r.Item("EncounterKey") = dr.Item("EncounterKey")
                         'this is a date
-                        r.Item("StartDate") = enddate
+                        r.Item("StartDate") = eventDay
                         r.Item("DateRecorded") = dr.Item("DateRecorded")
                         r.Item("Extension") = dr.Item("Extension")
                         r.Item("Sex") = dr.Item("Sex")
