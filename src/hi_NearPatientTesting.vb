@@ -280,9 +280,9 @@ Public Class hi_NearPatientTesting
                     criteria = service.Select(ReadCodes.GetWhere("Completed"), "StartDate ASC")
                     If criteria.Length > 0 Then
                         For Each review As DataRow In criteria
-                            Dim ivfReview As Date = CDate(review("StartDate")).Date
-                            If ivfReview > enhanced Then
-                                dateRemoved = ivfReview
+                            Dim completedDate As Date = CDate(review("StartDate")).Date
+                            If completedDate > enhanced Then
+                                dateRemoved = completedDate
                                 NPTesting("DateRemoved") = dateRemoved
                                 auditOK = False
                                 NPTesting("OnRegister") = False
@@ -712,10 +712,10 @@ Public Class hi_NearPatientTesting
 
             For Each PatientRow As DataRow In E
 
-                Dim SummerDate As Date = Nothing
-                Dim Reason As String = ""
+                Dim completedDate As Date = Nothing
+                Dim completedReadcode As String = ""
                 Dim found As Boolean = False
-                Dim ivf As Date = CDate(PatientRow("StartDate")).Date
+                Dim startDay As Date = CDate(PatientRow("StartDate")).Date
                 Dim readcode As String = PatientRow("Readcode")
 
                 Dim service As DataTable = MainDataSet.Tables("ReadCodes").Clone
@@ -726,20 +726,20 @@ Public Class hi_NearPatientTesting
                 Dim criteria() As DataRow = service.Select(ReadCodes.GetWhere("Completed"), "StartDate ASC")
                 If criteria.Length > 0 Then
                     For Each row As DataRow In criteria
-                        Dim summer As Date = CDate(row("StartDate")).Date
-                        If summer > ivf Then
+                        Dim completedOn As Date = CDate(row("StartDate")).Date
+                        If completedOn > startDay Then
                             'new code was found that was further on in the financial year than the initial visit.
-                            SummerDate = summer
-                            Reason = row("ReadCode")
+                            completedDate = completedOn
+                            completedReadcode = row("ReadCode")
                             Exit For
                         End If
                     Next
                 End If
 
                 ' One debug entry is added per AuditTable row for the patient. With no later
-                ' Completed code, SummerDate stays at its minimum value and Reason stays
-                ' empty.
-                result = NPDebug.addPatient(PatientKey, ivf, readcode, SummerDate, Reason)
+                ' Completed code, completedDate stays at its minimum value and completedReadcode
+                ' stays empty.
+                result = NPDebug.addPatient(PatientKey, startDay, readcode, completedDate, completedReadcode)
             Next
 
             NPDebug.fillTable(PatientKey, MainDataSet.Tables("Debug"), True)
