@@ -574,8 +574,8 @@ Public Class hi_NearPatientTesting_old
                 Dim AuditDate As Date
                 Dim auditReadcode As String = patientRow("readcode")
 
-                Dim HighRiskStartedDate As Date = Nothing
-                Dim HighRiskStartedReadcode As String = ""
+                Dim completedDate As Date = Nothing
+                Dim completedReadcode As String = ""
 
                 'audit date
                 AuditDate = CType(patientRow("StartDate"), Date).Date
@@ -593,15 +593,15 @@ Public Class hi_NearPatientTesting_old
                         Dim rowDate As Date = CType(firstRow("StartDate"), Date).Date
                         'check completion
                         If rowDate > AuditDate Then
-                            HighRiskStartedDate = rowDate
-                            HighRiskStartedReadcode = firstRow("ReadCode")
+                            completedDate = rowDate
+                            completedReadcode = firstRow("ReadCode")
                             Exit For
                         End If
                     Next
                 End If
 
                 'create parent details
-                parent = NPDebug.addPatient(PatientKey, AuditDate, auditReadcode, HighRiskStartedDate, HighRiskStartedReadcode)
+                parent = NPDebug.addPatient(PatientKey, AuditDate, auditReadcode, completedDate, completedReadcode)
 
                 rows = dummy.Select(ReadCodes.GetWhere("HighRisk"), "StartDate DESC")
 
