@@ -135,8 +135,8 @@ Public Class hi_COPD
     Public Overridable Function DoAudit(ByVal worker As System.ComponentModel.BackgroundWorker) As Integer
         SVToolMain.FillPatients(AuditTable, readcodes.GetTriggerWhere, mainDataset, worker, False, TriggerErrors, "", False)
         Dim claims As Decimal = 0
-        Dim chgr As Decimal = 0
-        chgr = SVToolMain.ServiceControls.getBudget(ServiceName)
+        Dim budget As Decimal = 0
+        budget = SVToolMain.ServiceControls.getBudget(ServiceName)
         If AuditTable.Rows.Count > 0 Then
             a_nopatients = False
             ' VB "/" divides as floating point, so 3 rows give 33.33 each. The running total
@@ -156,7 +156,7 @@ Public Class hi_COPD
                     Dim m_dob As Date
                     Dim m_chi As String = ""
                     Dim m_patientkey As String
-                    Dim difference As Date
+                    Dim triggerDate As Date
                     Dim code As String
                     ' StrConv or the Date assignment throws on a DBNull name or date of birth. The
                     ' catch then lists the patient under Unhandled Errors with placeholder text.
@@ -166,7 +166,7 @@ Public Class hi_COPD
                     If IsDBNull(row("CHINumber")) = False Then 'Test if CHInumber is null
                         m_chi = row("CHINumber") 'fill chi number
                     End If
-                    difference = row("StartDate")
+                    triggerDate = row("StartDate")
                     code = row("Readcode")
                     m_patientkey = row("PatientKey") 'Fill patientkey
                     'Helps visualise problems in long running audits
@@ -178,7 +178,7 @@ Public Class hi_COPD
                     mainnodeinfo.IsMainNode = True
                     mainnodeinfo.AllowDebug = True
                     root.Tag = mainnodeinfo
-                    root.Text = mainnodeinfo.NodeText(difference, "")
+                    root.Text = mainnodeinfo.NodeText(triggerDate, "")
                     'Create temp table for patients readcodes
 
                     Dim table As DataTable = mainDataset.Tables("ReadCodes").Clone
@@ -321,8 +321,8 @@ Public Class hi_COPD
             output.AddMoney("Possible additional unearned income if failing patients pass", Payment * counts.GetCount("Fail"), True)
 
             ' A budget of zero is taken as no budget set, and the budget line is left out.
-            If chgr <> 0 Then
-                output.AddAnnualBudget(claims, chgr)
+            If budget <> 0 Then
+                output.AddAnnualBudget(claims, budget)
             End If
             worker.ReportProgress(100)
             SVToolMain.SetStatusText(ServiceName & ": Audit complete!")
