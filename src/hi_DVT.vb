@@ -74,7 +74,7 @@ Public Class hi_DVT
 
             ' Sorted ascending so the earliest result inside the window is the one that gets paid.
             readcodeRows = CType(readcodeData.Select(readcodes.GetWhere("Result"), "StartDate ASC"), RCData.ReadcodesRow())
-            addNode(node, TreeIcon.DopplerScan, CType(curCatient.StartDate.ToString("dd/MM/yyyy") & " - DVT - Enhanced service admin", String), "Read code: " & curCatient.Readcode, "Suspected DVT", System.Drawing.Color.DarkGreen)
+            addNode(node, TreeIcon.DopplerScan, curCatient.StartDate.ToString("dd/MM/yyyy") & " - DVT - Enhanced service admin", "Read code: " & curCatient.Readcode, "Suspected DVT", System.Drawing.Color.DarkGreen)
 
             Dim feePayable As Decimal = decimal.Zero
             Dim AExists As Boolean = False
@@ -84,7 +84,7 @@ Public Class hi_DVT
                     ' Example: admin on 03/05 accepts results dated 03/05 to 10/05.
                     If readcodeRow.StartDate.Date >= curCatient.StartDate.Date And readcodeRow.StartDate.Date <= curCatient.StartDate.AddDays(7).Date Then
                         AExists = True
-                        addNode(node, TreeIcon.DopplerScan, CType(readcodeRow.StartDate.ToString("dd/MM/yyyy") & " - Doppler studies result " & readcodes.GetDescription(readcodeRow.Readcode), String), "Read code: " & readcodeRow.Readcode, "Doppler Studies", System.Drawing.Color.DarkGreen)
+                        addNode(node, TreeIcon.DopplerScan, readcodeRow.StartDate.ToString("dd/MM/yyyy") & " - Doppler studies result " & readcodes.GetDescription(readcodeRow.Readcode), "Read code: " & readcodeRow.Readcode, "Doppler Studies", System.Drawing.Color.DarkGreen)
                         Select Case readcodes.GetFlag(readcodeRow.Readcode)
                             Case 1
                                 feePayable = Me.PaymentHigher
@@ -104,15 +104,15 @@ Public Class hi_DVT
                 If Not AExists Then
                     ' Stays True only when no result is dated on or after the referral. It then
                     ' reports "not recorded" instead of a late result.
-                    Dim found As Boolean = True
+                    Dim noLaterResult As Boolean = True
                     For Each readcodeRow In readcodeRows
                         If readcodeRow.StartDate.Date >= curCatient.StartDate Then
-                            found = False
+                            noLaterResult = False
                             addNode(node, TreeIcon.Failed, "Doppler Studies Result not valid", "Must be recorded with in a week of Enhanced service admin code." & ControlChars.NewLine & "A result was recorded on " & readcodeRow.StartDate.ToString("dd/MM/yyyy") & " (Read code: " & readcodeRow.Readcode & ")", "Doppler Studies Result", System.Drawing.Color.Red)
                             AddFail("Doppler Studies", "Must be recorded with in a week of Enhanced service admin code." & ControlChars.NewLine & "A result was recorded on " & readcodeRow.StartDate.ToString("dd/MM/yyyy"), curCatient)
                         End If
                     Next
-                    If found Then
+                    If noLaterResult Then
                         addNode(node, TreeIcon.Failed, "Doppler Studies Result - not recorded", "Must be recorded with in a week of Enhanced service admin code." & ControlChars.NewLine & "No result was recorded since being referred.", "Doppler Studies", System.Drawing.Color.Red)
                         AddFail("Doppler Studies", "Must be recorded with in a week of Enhanced service admin code." & ControlChars.NewLine & "No result was recorded since being referred.", curCatient)
                     End If
@@ -161,11 +161,11 @@ Public Class hi_DVT
             ' but only if a result falls within 7 days.
             If Not FoundMatching Then
                 Dim added As Boolean = False
-                addNode(node, SVToolMain.TreeIcon.None, CType(StartDate.ToString("dd/MM/yyyy") & " - Suspected DVT", String), "Read code: " & curCatient.Readcode, "Suspected DVT", System.Drawing.Color.DarkGray)
+                addNode(node, SVToolMain.TreeIcon.None, StartDate.ToString("dd/MM/yyyy") & " - Suspected DVT", "Read code: " & curCatient.Readcode, "Suspected DVT", System.Drawing.Color.DarkGray)
                 ' Newest first, so the loop can stop as soon as results fall before the referral.
                 For Each readcodeRow In readcodeData.Select(readcodes.GetWhere("result"), "StartDate DESC")
                     If readcodeRow.StartDate.Date >= curCatient.StartDate.Date And readcodeRow.StartDate.Date <= curCatient.StartDate.AddDays(7).Date Then
-                        addNode(node, SVToolMain.TreeIcon.None, CType(readcodeRow.StartDate.ToString("dd/MM/yyyy") & " - Doppler Studies result", String), "", "Doppler Studies", System.Drawing.Color.DarkGray)
+                        addNode(node, SVToolMain.TreeIcon.None, readcodeRow.StartDate.ToString("dd/MM/yyyy") & " - Doppler Studies result", "", "Doppler Studies", System.Drawing.Color.DarkGray)
                         added = True
                         Exit For
                     ElseIf readcodeRow.StartDate.Date < curCatient.StartDate Then
