@@ -217,7 +217,7 @@ Module hi_basket_audit
 
         ' The .escro name is the XML path with its ".xml" ending swapped, so any numbered suffix
         ' carries over.
-        Dim TempFile As String = CStr(XmlFileName.Substring(0, XmlFileName.LastIndexOf(".xml"))) & ".escro"
+        Dim TempFile As String = XmlFileName.Substring(0, XmlFileName.LastIndexOf(".xml")) & ".escro"
         Dim zipStream As New FileStream(TempFile, FileMode.Create)
         ' This writes raw Deflate data with no zip or gzip header, so whatever reads the .escro
         ' file must inflate it with a Deflate stream.
