@@ -773,14 +773,13 @@ Public Class hi_MinorInjury
         Dim Start As DateTime = Now()
 
         Dim rows As DataRow() = AuditTable.Select("PatientKey = '" & patientKey & "'")
-        Dim Examination As DataRow() = rows
 
-        If Examination.Length > 0 Then
-            ' For each Examination rows in the DB for the current patient, add it
+        If rows.Length > 0 Then
+            ' For each row in the DB for the current patient, add it
             ' to the current view
 
             Dim patientDebug As ServiceDebug.DebugPatient
-            For Each row As DataRow In Examination
+            For Each row As DataRow In rows
 
                 Dim ServiceDate As Date = CDate(row.Item("StartDate"))
                 ' The time of day is dropped, as DoAudit does for the service date.
