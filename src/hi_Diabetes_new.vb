@@ -627,7 +627,6 @@ Public Class hi_Diabetes_new
         Dim PracticeInsulin As Boolean = False
         Dim screeningPassed As Integer = 0
 
-        Dim start15 As Date = FifteenStart
 #Region "Check age for entry into the audit"
         ' ageEnd (age at AuditEnd) sets the consultant bands; ageEOY (age at year end) decides
         ' entry and the eGFR exemption.
@@ -894,7 +893,7 @@ Public Class hi_Diabetes_new
                 PatientRow("Scr_CurrentTreatment") = "Fail"
             End If
             'LOC criteria #5
-            ret = DoDateAudit("Locus of care", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("CareTypes"), True, True)
+            ret = DoDateAudit("Locus of care", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("CareTypes"), True, True)
             If ret.pass Then
                 screeningPassed += 1
                 PatientRow("Scr_LocusOfCare") = "Pass"
@@ -904,7 +903,7 @@ Public Class hi_Diabetes_new
                 PatientRow("Scr_LocusOfCare") = "Fail"
             End If
             'SmokingStatus criteria #6
-            ret = DoDateAudit("Smoking Status", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("Smoking"), True, True)
+            ret = DoDateAudit("Smoking Status", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("Smoking"), True, True)
             If ret.ResultDate = Nothing Then
                 NextResultDate = Now.AddMonths(-1)
             Else
@@ -930,7 +929,7 @@ Public Class hi_Diabetes_new
             End If
             'Smoking cessation advice if the patient is a current smoker or the status is unknown
             If Smoke = 0 Then
-                ret = DoDateAudit("Smoking Cessation Advice", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("SmokeCess"), False, True)
+                ret = DoDateAudit("Smoking Cessation Advice", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("SmokeCess"), False, True)
 
                 If ret.ResultDate = Nothing Then
                     NextResultDate = Now.AddMonths(-1)
@@ -972,7 +971,7 @@ Public Class hi_Diabetes_new
                 patient.ScreGFR.Incriment(1)
                 screeningPassed += 1
             Else
-                ret = DoDateAudit("eGFR", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("eGFR"), False, True)
+                ret = DoDateAudit("eGFR", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("eGFR"), False, True)
                 If ret.ResultDate = Nothing Then
                     NextResultDate = Now.AddMonths(-1)
                 Else
@@ -991,7 +990,7 @@ Public Class hi_Diabetes_new
             End If
 
             'Total Cholesterol
-            ret = DoDateAudit("Total Cholesterol", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("TotChol"), False, True)
+            ret = DoDateAudit("Total Cholesterol", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("TotChol"), False, True)
             If ret.ResultDate = Nothing Then
                 NextResultDate = Now.AddMonths(-1)
             Else
@@ -1012,12 +1011,12 @@ Public Class hi_Diabetes_new
             Dim screeningURM As Integer = screeningPassed
             'Urinary microalbumin criteria #10
             'Pass if urine protein test exists
-            ret = DoDateAudit("Microalbumin Result", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("UrinMicro", 1), False, False)
+            ret = DoDateAudit("Microalbumin Result", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("UrinMicro", 1), False, False)
             If ret.pass Then
                 screeningPassed += 1
             Else
                 'Pass if albuminuria is recorded
-                ret = DoDateAudit("Microalbumin Result", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("Albumin", 3), False, False)
+                ret = DoDateAudit("Microalbumin Result", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("Albumin", 3), False, False)
                 If ret.pass Then
                     screeningPassed += 1
                 Else
@@ -1039,7 +1038,7 @@ Public Class hi_Diabetes_new
             If screeningURM = screeningPassed Then
                 ' This call only produces the fail node and FailReason over the flag 1 and
                 ' albuminuria codes together. Its pass value is not used.
-                ret = DoDateAudit("Urinary Microalbumin Result", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere(New EScroSVNew.readCodeList.ReadCodeQueryParameter("UrinMicro", 1), New EScroSVNew.readCodeList.ReadCodeQueryParameter(readcodes.GetWhere("Albumin", 3))), False, True)
+                ret = DoDateAudit("Urinary Microalbumin Result", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere(New EScroSVNew.readCodeList.ReadCodeQueryParameter("UrinMicro", 1), New EScroSVNew.readCodeList.ReadCodeQueryParameter(readcodes.GetWhere("Albumin", 3))), False, True)
                 AddFail("Screening: Urinary Microalbumin Result", ret.FailReason, PatientRow)
                 PatientRow("Scr_UM") = "Fail"
             Else
@@ -1066,7 +1065,7 @@ Public Class hi_Diabetes_new
                 Dim pulse_count As Integer = 0
                 Dim footNodeDate As Date = Nothing
                 'Foot Pulses
-                ret = DoDateAudit("Foot pulses", start15, AuditEnd, footNode, PatientsReadcodes, readcodes.GetWhere("FootPulse"), False, True)
+                ret = DoDateAudit("Foot pulses", FifteenStart, AuditEnd, footNode, PatientsReadcodes, readcodes.GetWhere("FootPulse"), False, True)
                 footNodeDate = ret.ResultDate
                 If ret.pass Then
                     pulse_count += 1
@@ -1076,7 +1075,7 @@ Public Class hi_Diabetes_new
                     FailReason &= If(FailReason = "", "", Chr(13) & Chr(10)) & "Foot pulses"
                 End If
                 'Foot Sensation
-                ret = DoDateAudit("Foot sensation", start15, AuditEnd, footNode, PatientsReadcodes, readcodes.GetWhere("FootSens"), False, True)
+                ret = DoDateAudit("Foot sensation", FifteenStart, AuditEnd, footNode, PatientsReadcodes, readcodes.GetWhere("FootSens"), False, True)
                 ' Keeps the latest of the three foot result dates. An empty ResultDate is
                 ' Date.MinValue, so it never overtakes a real date, and the Nothing test lets the
                 ' first real date replace an empty one.
@@ -1090,7 +1089,7 @@ Public Class hi_Diabetes_new
 
                 End If
                 'Foot Risk Status
-                ret = DoDateAudit("Foot risk status", start15, AuditEnd, footNode, PatientsReadcodes, readcodes.GetWhere("FootRisk"), False, True)
+                ret = DoDateAudit("Foot risk status", FifteenStart, AuditEnd, footNode, PatientsReadcodes, readcodes.GetWhere("FootRisk"), False, True)
                 If footNodeDate = Nothing Or ret.ResultDate > footNodeDate Then footNodeDate = ret.ResultDate
                 If ret.pass Then
                     pulse_count += 1
@@ -1136,7 +1135,7 @@ Public Class hi_Diabetes_new
             End If
 
             '#13 Management Plan audit
-            ret = DoDateAudit("Management Plan", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("ManPlan"), False, True)
+            ret = DoDateAudit("Management Plan", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("ManPlan"), False, True)
             If ret.ResultDate = Nothing Then
                 NextResultDate = Now.AddMonths(-1)
             Else
@@ -1154,7 +1153,7 @@ Public Class hi_Diabetes_new
             End If
 
             '#14 Alcohol consumption
-            ret = DoDateAudit("Alcohol Consumption", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("Alcohol"), False, True)
+            ret = DoDateAudit("Alcohol Consumption", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("Alcohol"), False, True)
             If ret.ResultDate = Nothing Then
                 NextResultDate = Now.AddMonths(-1)
             Else
@@ -1171,7 +1170,7 @@ Public Class hi_Diabetes_new
                 PatientRow("Scr_Alcohol") = "Fail"
             End If
             ' #15 Albumin Excretion Stage -
-            ret = DoDateAudit("Albumin Excretion Stage", start15, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("Albumin"), True, True)
+            ret = DoDateAudit("Albumin Excretion Stage", FifteenStart, AuditEnd, pNode, PatientsReadcodes, readcodes.GetWhere("Albumin"), True, True)
             If ret.pass Then
                 screeningPassed += 1
                 PatientRow("Scr_Albumin") = "Pass"
