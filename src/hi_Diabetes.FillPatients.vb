@@ -122,10 +122,10 @@ Partial Public Class hi_Diabetes
                     S.CurrentDiagnosis = ThisDate
                     S.patientKey = ThisKey
                     S.tableRow = al
-                    ' The patient is listed even when the row is held out below, so later rows for
-                    ' that key merge into a row that is not in the table.
-                    PatientList.Add(S)
                     If FirstDiagDate <= AuditEnd Then
+                        ' Only a patient whose row is kept is listed, so an older row of a patient
+                        ' held out below starts a row of its own.
+                        PatientList.Add(S)
                         Try
                             ' An exception here, such as a key clash, is logged as a duplicate and
                             ' the build carries on.

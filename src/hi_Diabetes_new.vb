@@ -1774,13 +1774,12 @@ Public Class hi_Diabetes_new
                     diabeticPat.CurrentDiagnosis = StartDate
                     diabeticPat.patientKey = PatientKey
                     diabeticPat.tableRow = rRow
-                    Diabetics.Add(diabeticPat)
                     ' Completion keeps the time of day, unlike StartDate. A row is added only if
                     ' the latest trigger is on or before AuditEnd; otherwise it goes to the
-                    ' trigger errors. The patient object is added either way, so that patient's
-                    ' older triggers are then treated as repeats and never make a row of their
-                    ' own.
+                    ' trigger errors. Only a kept patient is collected, so the older triggers of a
+                    ' patient held out make a row of their own.
                     If Completion <= AuditEnd Then
+                        Diabetics.Add(diabeticPat)
                         ' If the table rejects the row, it is logged as a duplicate entry and the
                         ' fill carries on.
                         Try

@@ -47,8 +47,7 @@ Module hi_basket_audit
                 "Connect Timeout=60;Provider=""SQLOLEDB.1"";Workstation ID=WORKSTATION01;" & _
                 "Use Encryption for Data=False;OLE DB Services=-4"
 
-        ' Any connection or query failure is ignored here. The file is still written with whatever
-        ' rows were loaded, possibly only the Root element.
+        ' A connection or query failure is shown, and no basket file is made or returned.
         Dim ThisConnection As OleDbConnection = Nothing
         Try
             ThisConnection = New OleDbConnection(ConnectionString)
@@ -110,6 +109,7 @@ Module hi_basket_audit
                 ' included alongside current ones.
                 If Not poptriggers2(ReadCodes.GetTriggerWhere, c.Triggers, ThisConnection, False) Then
                     SelectPerformed = True
+                    Return ""
                 End If
             Else
 
@@ -119,7 +119,8 @@ Module hi_basket_audit
             ThisConnection.Close()
 
         Catch e As Exception
-
+            MessageBox.Show(e.Message)
+            Return ""
         Finally
             If ThisConnection IsNot Nothing Then ThisConnection.Close()
         End Try

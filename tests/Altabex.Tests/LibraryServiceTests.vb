@@ -132,6 +132,8 @@ Public Class LibraryServiceTests
         Next
         Trigger(form, "2", "C10E.", diagnosed)
         AddEvent(form, "2", "66AQ.", SVToolMain.AuditEnd.AddMonths(-16))
+        ' A newer diagnosis after the audit end leaves the one in the period audited.
+        Trigger(form, "2", "C10E.", SVToolMain.AuditEnd.AddDays(10))
 
         Audit(form, form.Diabetes)
 

@@ -183,8 +183,8 @@ Public Class RunTests
 
     ''' <summary>
     ''' Submit after a month run, by the Outlook route: the submission file (practice header, the
-    ''' claim) and the saved mail to the CHP with it and the basket file attached (hi_basket_audit's
-    ''' OleDb connection cannot be made under Mono, so the basket holds no rows).
+    ''' claim) and the saved mail to the CHP with it attached. hi_basket_audit's OleDb connection
+    ''' cannot be made under Mono, so the failure is shown and no basket file goes with the mail.
     ''' </summary>
     <Fact>
     Public Sub SubmitWritesTheSubmissionFileAndSavesTheMail()
@@ -200,7 +200,7 @@ Public Class RunTests
             Assert.Contains("To: test.submissions@chp.example", mail)
             Assert.Contains("Subject: TalriVik Monthly Submission", mail)
             Assert.Contains("filename=" & IO.Path.GetFileName(file), mail)
-            Assert.Contains("filename=BasketAudit_P99_" & month & ".escro", mail)
+            Assert.DoesNotContain("filename=BasketAudit_", mail)
         End Sub)
     End Sub
 
